@@ -1,0 +1,25 @@
+Namespace Controls
+
+    Partial Public Class EditText
+        Inherits EditBase
+
+        'UserControl はコンポーネント一覧をクリーンアップするために dispose をオーバーライドします。
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then
+                If Not (components Is Nothing) Then
+                    components.Dispose()
+                End If
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private components As System.ComponentModel.IContainer
+
+        'Windows フォーム デザイナで必要です。
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            components = New System.ComponentModel.Container()
+        End Sub
+
+    End Class
+
+End Namespace

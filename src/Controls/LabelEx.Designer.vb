@@ -1,0 +1,27 @@
+Namespace Controls
+
+    Partial Public Class LabelEx
+        Inherits Label
+
+        'UserControl はコンポーネント一覧をクリーンアップするために dispose をオーバーライドします。
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing AndAlso Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private components As System.ComponentModel.IContainer
+
+#Region " Windows フォーム デザイナで生成されたコード "
+
+        'Windows フォーム デザイナで必要です。
+        <DebuggerStepThrough()> Private Sub InitializeComponent()
+            components = New System.ComponentModel.Container
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,8 @@
+Option Explicit On
+
+''' <summary>
+''' 取込ファイル一覧
+''' </summary>
+Public Class T070ImpResult
+
+End Class
