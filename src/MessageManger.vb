@@ -1,5 +1,7 @@
 Imports Byd.Connection
 
+Namespace Utility
+
 ''' <summary>
 ''' メッセージマスタより対象メッセージを取得する
 ''' </summary>
@@ -56,3 +58,5 @@ Public Class MessageManger
 
     End Function
 End Class
+
+End Namespace

@@ -116,6 +116,14 @@ Public Class SubKanshiMsgForm
         t.Start()
     End Sub
 
+    ''' <summary>
+    ''' 開いているFormをそのスレッド経由で閉じる
+    ''' </summary>
+    Private Shared Sub TheradCloseForm()
+        _frm.CallFormClose()
+        _frm = Nothing
+    End Sub
+
     Public Sub New()
 
         ' この呼び出しは、Windows フォーム デザイナで必要です。
@@ -134,8 +142,8 @@ Public Class SubKanshiMsgForm
         ' enables sound, and CONSTANT03 is a file name relative to the application folder.
         dataRow = Entity.T070SigStgMst.FindByPrimaryKey("70", "0")
         If (dataRow Is Nothing = False) Then
-            strKanshiSound = Utility.ReplaceNullValueAsString(dataRow("CONSTANT02"), String.Empty).Trim()
-            strKanshiMsgFile = Utility.ReplaceNullValueAsString(dataRow("CONSTANT03"), String.Empty).Trim()
+            strKanshiSound = Utility.Core.ReplaceNullValueAsString(dataRow("CONSTANT02"), String.Empty).Trim()
+            strKanshiMsgFile = Utility.Core.ReplaceNullValueAsString(dataRow("CONSTANT03"), String.Empty).Trim()
         End If
 
         Dim sCode As String

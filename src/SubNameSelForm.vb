@@ -73,8 +73,8 @@ Public Class SubNameSelForm
             Dim row As DataRow = DirectCast(Me.frgGrid.Rows(Me.frgGrid.RowSel).DataSource, DataRowView).Row
 
             Me.row = New RecodeRow
-            Me.row.code = Utility.ReplaceNullValueAsString(row.Item("code"), "")
-            Me.row.name = Utility.ReplaceNullValueAsString(row.Item("name"), "")
+            Me.row.code = Utility.Core.ReplaceNullValueAsString(row.Item("code"), "")
+            Me.row.name = Utility.Core.ReplaceNullValueAsString(row.Item("name"), "")
 
             ' Setting DialogResult closes the modal dialog.
             Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -92,8 +92,8 @@ Public Class SubNameSelForm
         Dim row As DataRow = DirectCast(Me.frgGrid.Rows(Me.frgGrid.RowSel).DataSource, DataRowView).Row
 
         Me.row = New RecodeRow
-        Me.row.code = Utility.ReplaceNullValueAsString(row.Item("code"), "")
-        Me.row.name = Utility.ReplaceNullValueAsString(row.Item("name"), "")
+        Me.row.code = Utility.Core.ReplaceNullValueAsString(row.Item("code"), "")
+        Me.row.name = Utility.Core.ReplaceNullValueAsString(row.Item("name"), "")
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub

@@ -1,4 +1,4 @@
-Imports Priralor.Connection
+Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity.T070DpcPlnTrxHer
 

@@ -197,10 +197,10 @@ Public Class SubYubingyoForm
     Public Shared Function GetPostRow(ByVal dr As DataRow) As Entity.T021Office.OfficeRow
         '2011/11/21　郵便局マスタ変更 Start
         Dim data As New Entity.T021Office.OfficeRow
-        data.OBsNme = Utility.ReplaceNullValueAsString(dr.Item("OfficeName"), "")
-        data.RpsTelNum = Utility.ReplaceNullValueAsString(dr.Item("OfficeTel"), "")
-        data.OBsPslNum = Utility.ReplaceNullValueAsString(dr.Item("OfficeZip"), "")
-        data.OBsAdr = Utility.ReplaceNullValueAsString(dr.Item("OfficeJyusho"), "")
+        data.OBsNme = Utility.Core.ReplaceNullValueAsString(dr.Item("OfficeName"), "")
+        data.RpsTelNum = Utility.Core.ReplaceNullValueAsString(dr.Item("OfficeTel"), "")
+        data.OBsPslNum = Utility.Core.ReplaceNullValueAsString(dr.Item("OfficeZip"), "")
+        data.OBsAdr = Utility.Core.ReplaceNullValueAsString(dr.Item("OfficeJyusho"), "")
         '2011/11/21　郵便局マスタ変更 End
         Return data
     End Function
@@ -236,8 +236,8 @@ Public Class SubYubingyoForm
         Dim rowView As DataRowView = Me.frgGrid.Rows(Me.frgGrid.RowSel).DataSource
         Dim dr As DataRow = rowView.Row
 
-        Dim pfcCode As String = Utility.ReplaceNullValueAsString(dr.Item("AllPfcCod"), String.Empty)
-        Dim cty As String = Utility.ReplaceNullValueAsString(dr.Item("CtyDivWadTwnVlgCod"), String.Empty)
+        Dim pfcCode As String = Utility.Core.ReplaceNullValueAsString(dr.Item("AllPfcCod"), String.Empty)
+        Dim cty As String = Utility.Core.ReplaceNullValueAsString(dr.Item("CtyDivWadTwnVlgCod"), String.Empty)
         ' Fixed values, so only the prefecture and city codes of the row vary the lookup.
         Dim strChoChm As String = "000"
         Dim strBanGouNum As String = "000"
@@ -248,7 +248,7 @@ Public Class SubYubingyoForm
             ' Writes into the grid's bound row, so the cell shows the new text. The address
             ' becomes the prefecture name plus the city name, both trimmed, e.g. "東京都" + "千代田区"
             ' gives "東京都千代田区". With no master row, the office's own OfficeJyusho is kept.
-            dr.Item("OfficeJyusho") = Utility.ReplaceNullValueAsString(dtKajo.Rows(0).Item("AllPfcNme"), String.Empty).Trim + Utility.ReplaceNullValueAsString(dtKajo.Rows(0).Item("CtyDivWadTwnVlgNme"), String.Empty).Trim
+            dr.Item("OfficeJyusho") = Utility.Core.ReplaceNullValueAsString(dtKajo.Rows(0).Item("AllPfcNme"), String.Empty).Trim + Utility.Core.ReplaceNullValueAsString(dtKajo.Rows(0).Item("CtyDivWadTwnVlgNme"), String.Empty).Trim
         End If
 
         m_JISData = Nothing
@@ -319,15 +319,15 @@ Public Class SubYubingyoForm
             Dim strChoChm As String
             Dim strBanGouNum As String
             Dim dr As DataRow = searchData.Rows(0)
-            pfcCode = Utility.ReplaceNullValueAsString(dr.Item("AllPfcCod"), String.Empty)
-            cty = Utility.ReplaceNullValueAsString(dr.Item("CtyDivWadTwnVlgCod"), String.Empty)
+            pfcCode = Utility.Core.ReplaceNullValueAsString(dr.Item("AllPfcCod"), String.Empty)
+            cty = Utility.Core.ReplaceNullValueAsString(dr.Item("CtyDivWadTwnVlgCod"), String.Empty)
             strChoChm = "000"
             strBanGouNum = "000"
 
             Dim dtKajo As DataTable = Entity.T021AddressKajo.GetAddresKajo(pfcCode, cty, strChoChm, strBanGouNum)
 
             If dtKajo.Rows.Count > 0 Then
-                dr.Item("OfficeJyusho") = Utility.ReplaceNullValueAsString(dtKajo.Rows(0).Item("AllPfcNme"), String.Empty).Trim + Utility.ReplaceNullValueAsString(dtKajo.Rows(0).Item("CtyDivWadTwnVlgNme"), String.Empty).Trim
+                dr.Item("OfficeJyusho") = Utility.Core.ReplaceNullValueAsString(dtKajo.Rows(0).Item("AllPfcNme"), String.Empty).Trim + Utility.Core.ReplaceNullValueAsString(dtKajo.Rows(0).Item("CtyDivWadTwnVlgNme"), String.Empty).Trim
             End If
 
             retData = GetPostRow(dr)

@@ -8,6 +8,7 @@ Namespace Controls
         Property GuideText As String
         ReadOnly Property CanGotFocus As Boolean
         Function SetFocus() As Boolean
+        Property Value As Object
     End Interface
 
     ''' <summary>

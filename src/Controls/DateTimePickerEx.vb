@@ -93,7 +93,7 @@ Namespace Controls
         End Property
 
         ''' <summary>コントロール値</summary>
-        Public Overloads Property Value As Object
+        Public Overloads Property Value As Object Implements IControlEx.Value
             Get
                 Return MyBase.Value
             End Get

@@ -53,7 +53,7 @@ Namespace Controls
         ''' </summary>
         Private m_DataBindMode As Boolean = False
         ''' <summary>コントロール値</summary>
-        Public Overridable Shadows Property Value As Object
+        Public Overridable Shadows Property Value As Object Implements IControlEx.Value
             Get
                 If m_DataBindMode Then
                     Return Me.SelectedValue

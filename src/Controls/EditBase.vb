@@ -69,7 +69,7 @@ Public MustInherit Class EditBase
             End Get
         End Property
 
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return Nothing
             End Get

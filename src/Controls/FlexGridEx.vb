@@ -62,7 +62,7 @@ Namespace Controls
         ''' </summary>
         ''' <param name="Value"></param>
         ''' <remarks></remarks>
-        Public Shadows Overridable Property Value() As Object
+        Public Shadows Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return Nothing
             End Get

@@ -26,7 +26,7 @@ Namespace Controls
         ''' <summary>値の取得</summary>
         ''' <returns>Object:値が返されます</returns>
         ''' <remarks></remarks>
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return Me.Text
             End Get

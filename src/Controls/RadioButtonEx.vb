@@ -138,7 +138,7 @@ Namespace Controls
         ''' <summary>値の取得</summary>
         ''' <returns>Object:値が返されます</returns>
         ''' <remarks></remarks>
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             'テキストべつに返さないよ チェック状態を返すよ！！
             Get
                 ' Value is the Checked state, not the Text.

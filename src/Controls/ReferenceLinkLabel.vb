@@ -37,7 +37,7 @@ Namespace Controls
         ''' <summary>値の取得</summary>
         ''' <returns>Object:null固定</returns>
         ''' <remarks>値として必ず空を返します</remarks>
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 'なにも返さないよ
                 Return Nothing

@@ -98,7 +98,7 @@ Namespace Controls
         ''' <value></value>
         ''' <returns>Object:空文字が返されます</returns>
         ''' <remarks></remarks>
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 'なにも返さないよ
                 Return ""

@@ -125,7 +125,7 @@ Namespace Controls
             Return False
         End Function
 
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return (Me.Text)
             End Get

@@ -56,7 +56,7 @@ Namespace Controls
         ''' <summary>
         ''' Always returns an empty string; assigned values are discarded.
         ''' </summary>
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return ""
             End Get

@@ -73,7 +73,7 @@ Namespace Controls
         ''' <summary>
         ''' The getter always returns Nothing. Setting Nothing unbinds DataSource.
         ''' </summary>
-        Public Overridable Property Value() As Object
+        Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return Nothing
             End Get

@@ -41,7 +41,7 @@ Namespace Entity
             sql.AppendLine(" WHERE 1=1           ")
             sql.AppendLine(" AND CorCod = " & SqlHelper.GetSqlCharForString(lin_shop_cop_cd))
             sql.AppendLine(" AND OBsCod = " & SqlHelper.GetSqlCharForString(lin_shop_cd))
-            If SystemContext.SysInfo.SQLType = Constant.SQLType.Access Then
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 ' Access and SQL Server each build today as an eight-digit yyyymmdd string.
                 ' Because the bounds have the same fixed width, string comparison orders them like
                 ' dates.
@@ -208,7 +208,7 @@ Namespace Entity
                     sql.AppendLine(" AND OO.OBsNme = " & SqlHelper.GetSqlCharForString(searchCode))
             End Select
 
-            If SystemContext.SysInfo.SQLType = Constant.SQLType.Access Then
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 sql.AppendLine(" AND Format(now(), 'yyyymmdd') BETWEEN OO.RcdAplSttYmd AND OO.RcdAplTmtYmd ")
             Else
                 sql.AppendLine(" AND CONVERT(varchar(8), GETDATE(), 112) BETWEEN OO.RcdAplSttYmd AND OO.RcdAplTmtYmd ")
@@ -224,7 +224,7 @@ Namespace Entity
             sql.AppendLine(" O1.CorCod = O.CorCod ")         ' '局コーポ－レーションコード
             sql.AppendLine(" AND O1.OBsCod = O.OBsCod ") ' '郵便局コ－ド
             sql.AppendLine(" AND O1.OBsPslNum = O.OBsPslNum ") ' '郵便局郵便番号
-            If SystemContext.SysInfo.SQLType = Constant.SQLType.Access Then
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 sql.AppendLine(" AND Format(now(), 'yyyymmdd') BETWEEN O.RcdAplSttYmd AND O.RcdAplTmtYmd ")
             Else
                 sql.AppendLine(" AND CONVERT(varchar(8), GETDATE(), 112) BETWEEN O.RcdAplSttYmd AND O.RcdAplTmtYmd ")
@@ -310,7 +310,7 @@ Namespace Entity
             sql.AppendLine("   MAX(CorCod) as CorCod, OBsCod as OBsCod, OBsPslNum as OBsPslNum ")
             sql.AppendLine("   FROM T021Office ")
             sql.AppendLine("   WHERE 1=1 ")
-            If SystemContext.SysInfo.SQLType = Constant.SQLType.Access Then
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 sql.AppendLine("   AND Format(now(), 'yyyymmdd') BETWEEN RcdAplSttYmd AND RcdAplTmtYmd ")
             Else
                 sql.AppendLine("   AND CONVERT(varchar(8), GETDATE(), 112) BETWEEN RcdAplSttYmd AND RcdAplTmtYmd ")
@@ -350,7 +350,7 @@ Namespace Entity
             '住所仮名テーブルには大字・小字の概念がないので000に
             sql.AppendLine(" AND K.BigAzaPprNamCodKjo = '000'")
             sql.AppendLine(" AND K.AzaChoumeCodKjo = '000'")
-            If SystemContext.SysInfo.SQLType = Constant.SQLType.Access Then
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 sql.AppendLine(" AND Format(now(), 'yyyymmdd') BETWEEN O.RcdAplSttYmd AND O.RcdAplTmtYmd ")
                 sql.AppendLine(" AND Format(now(), 'yyyymmdd') BETWEEN K.RcdAplSttYmd AND K.RcdAplTmtYmd ")
             Else

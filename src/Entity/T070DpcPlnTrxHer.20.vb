@@ -59,9 +59,9 @@ Namespace Entity
                 ' meisai_no comes from the detail table, and the LEFT JOIN leaves it NULL for a
                 ' header with no detail row. Substituting 1 keeps the primary key column non-null,
                 ' which a DataTable key requires. SQL Server gets isnull and every other database
-                ' type gets IIF. The WHERE branches below test for FB instead, so the two choices
+                ' type gets IIF. The WHERE branches below test for Mdb instead, so the two choices
                 ' are made separately.
-                If SystemContext.SysInfo.SQLType = DBType.SQLServer Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     sb.AppendLine(" ,isnull(T070DpcPlnTrxBDw.meisai_no,1) AS meisai_no  ")
                 Else
                     sb.AppendLine(" ,IIF(T070DpcPlnTrxBDw.meisai_no IS NULL,1,T070DpcPlnTrxBDw.meisai_no) AS meisai_no                         ")
@@ -470,7 +470,7 @@ Namespace Entity
                         '   (4)予約作成済がNULL
                         '   (5)出荷元発払い　郵便区分:0：ゆうパック
                         '   (6) and (9) 出移元が異なる場合、出移元取得用のパラメータ
-                        If SystemContext.SysInfo.SQLType = DBType.FB Then
+                        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                             ' syuka_renkei_kbn is left unqualified, so it resolves only while a
                             ' single joined table has a column of that name. NULL counts as '0'
                             ' and passes this NOT IN, and that includes a header with no
@@ -548,7 +548,7 @@ Namespace Entity
                         ' and is excluded here. This is the mirror image of kubun "1", so a
                         ' yubin_sbt '0' row without a print date falls into only one of the two.
                         sb.AppendLine(" AND T070DpcPlnTrxHer_1.yubin_sbt = '0' ")
-                        If SystemContext.SysInfo.SQLType = DBType.FB Then
+                        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                             sb.AppendLine("AND IIF(syuka_renkei_kbn IS NULL, '0', syuka_renkei_kbn) IN ('1','2')")
                         Else
                             sb.AppendLine("AND ISNULL(syuka_renkei_kbn, '0') IN ('1','2')")
@@ -579,7 +579,7 @@ Namespace Entity
                         sb.AppendLine(" AND T070DpcPlnTrxHer_1.goirai_todokemail_kbn = '1' ")
                         ' A NULL or empty address fails this test. Only rows with a non-empty
                         ' goirai_mail1_adr and goirai_todokemail_kbn '1' remain.
-                        If SystemContext.SysInfo.SQLType = DBType.FB Then
+                        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                             sb.AppendLine("AND IIF(T070DpcPlnTrxHer_1.goirai_mail1_adr IS NULL, '', T070DpcPlnTrxHer_1.goirai_mail1_adr) <> '' ")
                         Else
                             sb.AppendLine("AND ISNULL(T070DpcPlnTrxHer_1.goirai_mail1_adr, '') <> '' ")

@@ -266,7 +266,7 @@ Namespace Entity
                 sql.AppendLine(" FROM                ")
                 ' The column references in this statement use the literal name T070DpcPlnTrxHer,
                 ' so the FROM must expose that name.
-                sql.AppendLine(" " & T070DpcPlnTrxHer.Table)
+                sql.AppendLine(" " & T070DpcPlnTrxHer.getJoin())
                 sql.AppendLine(" INNER JOIN T070DpcPlnTrxBDw   ")
                 sql.AppendLine(" ON  T070DpcPlnTrxHer.com_member_id = T070DpcPlnTrxBDw.com_member_id ")
                 sql.AppendLine(" AND  T070DpcPlnTrxHer.com_pc_id = T070DpcPlnTrxBDw.com_pc_id ")

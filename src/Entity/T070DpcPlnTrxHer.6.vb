@@ -32,7 +32,7 @@ Namespace Entity
                 ' group.
                 sql.AppendLine(" MIN(T070DpcPlnTrxHer_1.todoke_customerbar_cd) AS todoke_customerbar_cd ")
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_kokyaku_key_cd ")
-                If SystemContext.SysInfo.SQLType = SQLType.Oracle Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     ' This removes every hyphen from the zip, so hyphenated and plain zips group
                     ' together.
                     sql.AppendLine(",replace(T070DpcPlnTrxHer_1.todoke_kokyaku_zip,'-','') as todoke_kokyaku_zip")
@@ -61,7 +61,7 @@ Namespace Entity
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_saihaitatsumail_kbn ")
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_kyokudomemail_kbn ")
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_kokyaku_jis ")
-                If SystemContext.SysInfo.SQLType = SQLType.Oracle Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     ' Null parts become '' before concatenation so one null name part does not
                     ' null the whole result. rtrim drops trailing padding, so 'ABC   ' and 'DEF'
                     ' give 'ABCDEF'.
@@ -126,7 +126,7 @@ Namespace Entity
                         Case Else
                             kokyakuNm = SqlHelper.GetSqlCharForString(kokyakuNm)
                     End Select
-                    If SystemContext.SysInfo.SQLType = SQLType.Oracle Then
+                    If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                         ' The filter runs on the joined full name, so a search string can span the
                         ' boundary between name1 and name2.
                         sql.AppendLine(" AND isnull(rtrim(T070DpcPlnTrxHer_1.todoke_kokyaku1_nm),'') " & _
@@ -147,7 +147,7 @@ Namespace Entity
                         Case Else
                             kokyakuTel = SqlHelper.GetSqlCharForString(kokyakuTel)
                     End Select
-                    If SystemContext.SysInfo.SQLType = SQLType.Oracle Then
+                    If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                         ' A null phone is compared as '', so a prefix or partial pattern can still
                         ' match it, for example '%%'.
                         sql.AppendLine(" AND isnull(T070DpcPlnTrxHer_1.todoke_kokyaku_tel,'') LIKE " & kokyakuTel)
@@ -160,7 +160,7 @@ Namespace Entity
                 ' Histories with the same recipient values collapse into one row.
                 sql.AppendLine(" GROUP BY ")
                 sql.AppendLine(" T070DpcPlnTrxHer_1.todoke_kokyaku_key_cd ")
-                If SystemContext.SysInfo.SQLType = SQLType.Oracle Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     sql.AppendLine(",replace(T070DpcPlnTrxHer_1.todoke_kokyaku_zip,'-','') ")
                 Else
                     sql.AppendLine(",iif(instr(T070DpcPlnTrxHer_1.todoke_kokyaku_zip,'-')>0,mid(T070DpcPlnTrxHer_1.todoke_kokyaku_zip,1,3) + mid(T070DpcPlnTrxHer_1.todoke_kokyaku_zip,5,4),T070DpcPlnTrxHer_1.todoke_kokyaku_zip) ")
@@ -184,7 +184,7 @@ Namespace Entity
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_saihaitatsumail_kbn ")
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_kyokudomemail_kbn ")
                 sql.AppendLine(",T070DpcPlnTrxHer_1.todoke_kokyaku_jis ")
-                If SystemContext.SysInfo.SQLType = SQLType.Oracle Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     sql.AppendLine(",isnull(rtrim(T070DpcPlnTrxHer_1.todoke_kokyaku1_nm),'') " & _
                                    " + ISNULL(rtrim(T070DpcPlnTrxHer_1.todoke_kokyaku2_nm),'')  " & _
                                    " ")

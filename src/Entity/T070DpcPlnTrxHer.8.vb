@@ -114,7 +114,7 @@ Namespace Entity
                                                 , ByVal kanri_no As String _
                                                 , ByVal input_hojo_kbn As String) As Boolean
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Try
@@ -162,7 +162,7 @@ Namespace Entity
                                             ) As Boolean
 
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Try
@@ -207,7 +207,7 @@ Namespace Entity
                                             ) As Boolean
 
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Try
@@ -255,7 +255,7 @@ Namespace Entity
                                             ) As Boolean
 
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Try
@@ -309,7 +309,7 @@ Namespace Entity
                                                , ByVal argmatome_shinashohizei_kingaku As Integer _
                                                , ByVal argmatome_shinainshizei_kingaku As Integer) As Boolean
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Dim matome_shinakazei_kingaku As Integer = 0
@@ -326,11 +326,11 @@ Namespace Entity
 
                 sql.AppendLine(" UPDATE T070DpcPlnTrxHer_3    ")
 
-                ' Where the join goes depends on the SQL type. BD_PARTITION needs the "UPDATE
-                ' table JOIN ... SET" form, and BD_NO_PARTITION needs the "UPDATE ... SET ... FROM
+                ' Where the join goes depends on the SQL type. Mdb needs the "UPDATE
+                ' table JOIN ... SET" form, and SqlServer needs the "UPDATE ... SET ... FROM
                 ' ... JOIN" form further down. SQLType must be one of these two, because the WHERE
                 ' clause always refers to T070DpcPlnTrxHer_1.
-                If SystemContext.SysInfo.SQLType = DBSQLTypeValue.BD_PARTITION Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                     sql.AppendLine(" INNER JOIN T070DpcPlnTrxHer_1   ")
                     ' The join matches on all seven key columns, not just kanri_no, so each
                     ' T070DpcPlnTrxHer_3 row pairs with the T070DpcPlnTrxHer_1 row that has the
@@ -357,7 +357,7 @@ Namespace Entity
                 ' The write date comes from the client clock as an eight-digit yyyyMMdd string.
                 sql.AppendLine(",matome_kakikomi_ymd = " + SqlHelper.GetSqlCharForString(DateTime.Now.ToString("yyyyMMdd")))
 
-                If SystemContext.SysInfo.SQLType = DBSQLTypeValue.BD_NO_PARTITION Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     sql.AppendLine(" FROM T070DpcPlnTrxHer_3   ")
                     sql.AppendLine(" INNER JOIN T070DpcPlnTrxHer_1   ")
                     sql.AppendLine(" ON (T070DpcPlnTrxHer_3.com_member_id = T070DpcPlnTrxHer_1.com_member_id)  ")
@@ -414,7 +414,7 @@ Namespace Entity
                                                , ByVal argmatome_shinadai_kingaku As Integer _
                                                , ByVal argmatome_shinainshizei_kingaku As Integer) As Boolean
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Dim matome_sokin_kingaku As Integer = 0
@@ -426,7 +426,7 @@ Namespace Entity
 
                 sql.AppendLine(" UPDATE T070DpcPlnTrxHer_3    ")
 
-                If SystemContext.SysInfo.SQLType = DBSQLTypeValue.BD_PARTITION Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                     sql.AppendLine(" INNER JOIN T070DpcPlnTrxHer_1   ")
                     sql.AppendLine(" ON (T070DpcPlnTrxHer_3.com_member_id = T070DpcPlnTrxHer_1.com_member_id)  ")
                     sql.AppendLine(" AND (T070DpcPlnTrxHer_3.com_pc_id = T070DpcPlnTrxHer_1.com_pc_id)  ")
@@ -451,7 +451,7 @@ Namespace Entity
                 sql.AppendLine(",matome_sokin_kingaku = " + SqlHelper.GetSqlCharForNumber(matome_sokin_kingaku))
                 sql.AppendLine(",matome_kakikomi_ymd = " + SqlHelper.GetSqlCharForString(DateTime.Now.ToString("yyyyMMdd")))
 
-                If SystemContext.SysInfo.SQLType = DBSQLTypeValue.BD_NO_PARTITION Then
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
                     sql.AppendLine(" FROM T070DpcPlnTrxHer_3   ")
                     sql.AppendLine(" INNER JOIN T070DpcPlnTrxHer_1   ")
                     sql.AppendLine(" ON (T070DpcPlnTrxHer_3.com_member_id = T070DpcPlnTrxHer_1.com_member_id)  ")
@@ -494,7 +494,7 @@ Namespace Entity
                                             ) As Boolean
 
             Dim sql As New StringBuilder
-            Dim q As Query = Nothing
+            Dim q As PreparedQuery = Nothing
             Dim result As Boolean = False
 
             Try

@@ -31,14 +31,14 @@ Public Class T070PdtMst
     ''' <param name="shohin_cd">商品コード</param>
     ''' <returns>Dataオブジェクト</returns>
     ''' <remarks></remarks>
-    Public Shared Function FindByPrimaryKey(ByVal shohin_cd As String, ByVal dAccess As Connection.DataAccess) _
+    Public Shared Function FindByPrimaryKey(ByVal shohin_cd As String, ByVal dAccess As Byd.Connection.DataAccess) _
         As DataRow
 
         'デフォルト戻り値なし
         Dim dr As DataRow = Nothing
 
         Dim builder As New StringBuilder
-        Dim query As Connection.PreparedQuery = Nothing
+        Dim query As Byd.Connection.PreparedQuery = Nothing
 
         builder.AppendLine(" SELECT              ") '
         builder.AppendLine(" *                   ") '
@@ -67,7 +67,7 @@ Public Class T070PdtMst
             ' With no DataAccess passed, the query runs on the shared instance from GetInstance.
             ' Otherwise it runs on the caller's object.
             If dAccess Is Nothing Then
-                query = Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
+                query = Byd.Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
             Else
                 query = dAccess.CreatePreparedQuery(builder.ToString)
             End If
@@ -103,7 +103,7 @@ Public Class T070PdtMst
         ' cold-storage and registered-mail code names. It always uses the shared DataAccess
         ' instance.
         Dim builder As New StringBuilder
-        Dim query As Connection.PreparedQuery = Nothing
+        Dim query As Byd.Connection.PreparedQuery = Nothing
 
         builder.AppendLine(" SELECT              ") '
         builder.AppendLine("com_member_id") 'ｺﾐｭﾆｹｰｼｮﾝ会員ID
@@ -181,7 +181,7 @@ Public Class T070PdtMst
 
         Try
             ' This method takes no DataAccess, so it always runs on the shared instance.
-            query = Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
+            query = Byd.Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
             '変換処理
             query.Fill(dt)
             'データ取得
@@ -226,7 +226,7 @@ Public Class T070PdtMst
         'デフォルト戻り値なし
         Dim dt As New DataTable
         Dim builder As New StringBuilder
-        Dim query As Connection.PreparedQuery = Nothing
+        Dim query As Byd.Connection.PreparedQuery = Nothing
         ' With mode_start, TOP 50 together with the ORDER BY below returns the 50 lowest product
         ' codes, not an arbitrary 50.
         If mode_start = True Then
@@ -301,7 +301,7 @@ Public Class T070PdtMst
         builder.Append(" ORDER BY  shohin_cd   ") '
 
         Try
-            query = Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
+            query = Byd.Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
 
             '変換処理
             query.Fill(dt)
@@ -327,7 +327,7 @@ Public Class T070PdtMst
         'デフォルト戻り値なし
         Dim dt As New DataTable
         Dim builder As New StringBuilder
-        Dim query As Connection.PreparedQuery = Nothing
+        Dim query As Byd.Connection.PreparedQuery = Nothing
 
         builder.AppendLine(" SELECT              ") '
         builder.AppendLine(" *                   ") '
@@ -349,7 +349,7 @@ Public Class T070PdtMst
         builder.AppendLine(" AND shohin_nm = " & SqlHelper.GetSqlCharForString(shohin_nm)) '
 
         Try
-            query = Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
+            query = Byd.Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
 
             '変換処理
             query.Fill(dt)
@@ -416,14 +416,14 @@ Public Class T070PdtMst
     ''' <param name="shohin_cd">商品コード</param>
     ''' <returns>Dataオブジェクト</returns>
     ''' <remarks></remarks>
-    Public Shared Function FindByPrimaryKeyNotSetShohin(ByVal shohin_cd As String, ByVal dAccess As Connection.DataAccess) _
+    Public Shared Function FindByPrimaryKeyNotSetShohin(ByVal shohin_cd As String, ByVal dAccess As Byd.Connection.DataAccess) _
         As DataRow
 
         'デフォルト戻り値なし
         Dim dr As DataRow = Nothing
 
         Dim builder As New StringBuilder
-        Dim query As Connection.PreparedQuery = Nothing
+        Dim query As Byd.Connection.PreparedQuery = Nothing
 
         builder.AppendLine(" SELECT              ") '
         builder.AppendLine(" *                   ") '
@@ -455,7 +455,7 @@ Public Class T070PdtMst
             ' With no DataAccess passed, the query runs on the shared instance. Pass one to run it
             ' on the caller's own DataAccess object.
             If dAccess Is Nothing Then
-                query = Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
+                query = Byd.Connection.DataAccess.GetInstance.CreatePreparedQuery(builder.ToString)
             Else
                 query = dAccess.CreatePreparedQuery(builder.ToString)
             End If

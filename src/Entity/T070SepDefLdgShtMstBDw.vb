@@ -586,7 +586,7 @@ Public Class T070SepDefLdgShtMstBDw
         Dim selectSql As New StringBuilder
         Dim hTrue As Boolean = False
         '2009.10.13 SQLなんか違う時にそのまま返す
-        If SystemContext.SysInfo.SQLType <> SystemContext.EnumSQLType.SQLVer2005 Then
+        If SystemContext.SysInfo.SQLType <> SystemContext.SqlType.SqlServer Then
             Return True
         End If
         selectSql.AppendLine("SELECT * FROM T070SepDefLdgShtMstBDw")

@@ -78,7 +78,7 @@ Namespace Entity
             sSQL.AppendLine("      , H.CNT ")
             ' Access has no CASE expression, so iif is used there. Both forms give '' for copy_no
             ' 0 and 'COPY' for any other value.
-            If SystemContext.SysInfo.SQLType = SQLServerTypes.Access Then
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 sSQL.AppendLine("		,iif(H1.copy_no=0,'','COPY') as copy_kbn ")
             Else
                 sSQL.AppendLine("		,case when H1.copy_no=0 then '' else 'COPY' end as copy_kbn ")
@@ -874,7 +874,7 @@ Namespace Entity
 
             ' This only locks on SQL Server. On any other database type it returns True without
             ' touching the table.
-            If SystemContext.SysInfo.SQLType <> SQLServerTypes.SqlServer Then Return True
+            If SystemContext.SysInfo.SQLType <> SystemContext.SqlType.SqlServer Then Return True
 
             sSql.AppendLine("SELECT * FROM T070SepDefLdgShtMstHer")
             ' XLOCK with HOLDLOCK keeps exclusive locks on the matching rows until the enclosing

@@ -72,7 +72,7 @@ Public Class T070UsrLinMst
             sql.Append(" AND login_group_id = " + SqlHelper.GetSqlCharForString(SystemContext.LoginGroupID))
         End If
 
-        If SystemContext.SysInfo.SQLType = EnumSQLType.SQLAnyWhere Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             sql.Append(" ORDER BY com_member_id,com_pc_id,login_user_id ")
         Else
             sql.Append(" ORDER BY com_member_id,com_pc_id,login_user_id ")

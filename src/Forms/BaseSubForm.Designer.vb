@@ -1,7 +1,7 @@
 Namespace Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class BaseSubForm
-    Inherits jp.pelrora.LabelPrintClient.Z01I01V01.Forms.BaseControl
+    Inherits jp.pelrora.LabelPrintClient.Z01I01V01.BaseControl
 
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _

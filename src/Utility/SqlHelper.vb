@@ -167,15 +167,15 @@ Public Class SqlHelper
                 '検証値が有効な場合は値をシングルクォートで
                 '囲んで返却
 
-                If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
-                    ' The ORACLE setting uses plain quotes, so it's becomes 'it''s'.
+                If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
+                    ' The Mdb setting uses plain quotes, so it's becomes 'it''s'.
                     strVal = "'" & _
                                  ConvertSingleQuot( _
                                     Core.ReplaceNullValueAsString(objData, _
                                                 Space(0))) & _
                                             "'"
                 Else
-                    ' The N prefix makes a Unicode literal, and every SQLType other than ORACLE
+                    ' The N prefix makes a Unicode literal, and every SQLType other than Mdb
                     ' takes this branch. Example: it's becomes N'it''s'.
                     strVal = "N'" & _
                              ConvertSingleQuot( _
@@ -260,12 +260,12 @@ Public Class SqlHelper
             Else
                 sqlDate = CDate(objData).ToString("yyyy/MM/dd")
             End If
-            ' The formatted text goes through GetSqlCharForString, so on SQLSERVER it carries the
+            ' The formatted text goes through GetSqlCharForString, so on SqlServer it carries the
             ' N prefix. Any other SQLType leaves strVal empty.
             Select Case SystemContext.SysInfo.SQLType
-                Case SQL_TYPE.ORACLE
+                Case SystemContext.SqlType.Mdb
                     strVal = String.Format("cdate({0})", GetSqlCharForString(sqlDate))
-                Case SQL_TYPE.SQLSERVER
+                Case SystemContext.SqlType.SqlServer
                     strVal = String.Format("convert(datetime2, {0}, 120)", GetSqlCharForString(sqlDate))
             End Select
 
@@ -434,9 +434,9 @@ Public Class SqlHelper
     Public Shared Function ConvertSqlDate() As String
         Dim result As String = String.Empty
         ' Any SQLType other than these two yields an empty string.
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             result = "now()"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             result = "getdate()"
         End If
         Return result
@@ -459,10 +459,10 @@ Public Class SqlHelper
 
         ' The date comes from the server, not the client clock, and is returned as eight-digit
         ' yyyymmdd text. With no row the result is empty.
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             '現在日付型をlng型にcastする
             sbSql = "select CLng(format(date(),'yyyymmdd'))"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             '現在日付型をint型にcastする
             sbSql = "SELECT CONVERT(int, CONVERT(varchar(20), GETDATE(), 112))"
         End If
@@ -495,12 +495,12 @@ Public Class SqlHelper
         Dim sbSql As String = String.Empty
         ds = New DataTable()
 
-        ' On SQLSERVER, CONVERT(date, ...) drops the time, so the result is midnight of the
+        ' On SqlServer, CONVERT(date, ...) drops the time, so the result is midnight of the
         ' server's current day.
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             '現在日付を取得する
             sbSql = "select date()"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             '現在日付を取得する
             sbSql = "SELECT CONVERT(date,GETDATE())"
         End If
@@ -533,10 +533,10 @@ Public Class SqlHelper
         ds = New DataTable()
 
         ' Unlike GetNowDate, this keeps the server's time of day.
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             '現在日時を取得する
             sbSql = "select now()"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             '現在日時を取得する
             sbSql = "SELECT GETDATE()"
         End If
@@ -572,10 +572,10 @@ Public Class SqlHelper
 
         ' One day is subtracted before formatting, so date arithmetic handles month and year
         ' boundaries.
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             '前日日付をlng型にcastする
             sbSql = "select CLng(format(date()-1,'yyyymmdd'))"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             '前日日付をint型にcastする
             sbSql = "SELECT CONVERT(int, CONVERT(varchar(20), GETDATE() - 1, 112))"
         End If
@@ -610,11 +610,11 @@ Public Class SqlHelper
 
         Dim result As String = String.Empty
 
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             result = "" & attributeNM & " = (IIf(" & strCondition & "," & trueResult & "," & falseResult & "))"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
-            ' On SQLSERVER this is a simple CASE, so strCondition is compared for equality with
-            ' the current value of attributeNM. On ORACLE it is the test of IIf. All four
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
+            ' On SqlServer this is a simple CASE, so strCondition is compared for equality with
+            ' the current value of attributeNM. On Mdb it is the test of IIf. All four
             ' arguments are inserted verbatim and must already be SQL text, such as quoted
             ' literals.
             result = "" & attributeNM & " = (CASE " & attributeNM & " WHEN " & strCondition & " THEN " & trueResult & " ELSE " & falseResult & " END)"
@@ -631,11 +631,11 @@ Public Class SqlHelper
     Public Shared Function LockTable() As String
         Dim result As String = String.Empty
 
-        ' The hint goes right after the table name. ORACLE gets an empty string so the same SQL
+        ' The hint goes right after the table name. Mdb gets an empty string so the same SQL
         ' text works there, and the surrounding spaces allow direct concatenation.
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             result = ""
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             ' XLOCK with HOLDLOCK takes an exclusive lock and keeps it until the transaction ends.
             result = " WITH(XLOCK,HOLDLOCK) "
         End If
@@ -651,9 +651,9 @@ Public Class SqlHelper
     Public Shared Function LockTableRow() As String
         Dim result As String = String.Empty
 
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
             result = ""
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             ' UPDLOCK takes update locks held until the transaction ends, and ROWLOCK asks for row
             ' granularity.
             result = " WITH(ROWLOCK,UPDLOCK) "
@@ -672,11 +672,11 @@ Public Class SqlHelper
     Public Shared Function ConvertSqlBetween(ByVal argFrom As String, ByVal argTo As String) As String
         Dim result As String = String.Empty
 
-        If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
-            ' On ORACLE a null bound becomes 0. On SQLSERVER a null bound stays null, and the
+        If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
+            ' On Mdb a null bound becomes 0. On SqlServer a null bound stays null, and the
             ' BETWEEN then matches nothing. Both arguments are inserted verbatim.
             result = "between val(iif(isnull(" & argFrom & "),0," & argFrom & ")) and val(iif(isnull(" & argTo & "),0," & argTo & "))"
-        ElseIf SystemContext.SysInfo.SQLType = SQL_TYPE.SQLSERVER Then
+        ElseIf SystemContext.SysInfo.SQLType = SystemContext.SqlType.SqlServer Then
             ' Decimal(10) has scale 0 and holds at most 10 digits, so fractional parts are not
             ' kept and 11 or more integer digits raise an overflow error.
             result = "between Convert(Decimal(10)," & argFrom & ") and Convert(Decimal(10)," & argTo & ")"
@@ -697,13 +697,13 @@ Public Class SqlHelper
         Dim result As String = String.Empty
 
         Select Case jp.pelrora.LabelPrintClient.Z01I01V01.Configuration.SystemContext.SysInfo.SQLType
-            Case SQL_TYPE.ORACLE
-                ' The ORACLE form also replaces empty or space-only text, while the SQLSERVER form
+            Case SystemContext.SqlType.Mdb
+                ' The Mdb form also replaces empty or space-only text, while the SqlServer form
                 ' replaces only null. Both arguments are inserted verbatim, and value appears
                 ' three times.
                 result = String.Format("iif(isnull({0}) or trim({0}) = '', {1}, {0})", value, replaceValue)
 
-            Case SQL_TYPE.SQLSERVER
+            Case SystemContext.SqlType.SqlServer
                 result = String.Format("isnull({0}, {1})", value, replaceValue)
 
             Case Else

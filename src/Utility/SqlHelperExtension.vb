@@ -59,8 +59,8 @@ Public Module SqlHelperExtension
         ElseIf TypeOf value Is Decimal Then
             query.SetDecimal(bindname, Convert.ToDecimal(value))
         ElseIf TypeOf value Is DateTime Then
-            ' On ORACLE a DateTime is bound as yyyy/MM/dd HH:mm:ss text, and elsewhere as a date.
-            If SystemContext.SysInfo.SQLType = SQL_TYPE.ORACLE Then
+            ' On Mdb a DateTime is bound as yyyy/MM/dd HH:mm:ss text, and elsewhere as a date.
+            If SystemContext.SysInfo.SQLType = SystemContext.SqlType.Mdb Then
                 Dim datestr As String = Convert.ToDateTime(value).ToString("yyyy/MM/dd HH:mm:ss")
                 query.SetString(bindname, datestr)
             Else
