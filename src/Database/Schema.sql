@@ -9,7 +9,8 @@ CREATE TABLE emkbangokanri (
     commember_id TEXT, comgyoshu_kbn TEXT, kamotsushohin_cod TEXT, tokushuyuso_kbn TEXT, okurijo_kbn TEXT,
     comyukokigen_ymd TEXT, cominvoice_first_ymd TEXT, cominvoice_first_hms TEXT, cominvoice_no TEXT,
     cominvoice_sta_no TEXT, cominvoice_end_no TEXT,
-    PRIMARY KEY (commember_id, comgyoshu_kbn, kamotsushohin_cod, tokushuyuso_kbn, okurijo_kbn, cominvoice_first_ymd, cominvoice_first_hms)
+    PRIMARY KEY (commember_id, comgyoshu_kbn, kamotsushohin_cod, tokushuyuso_kbn, okurijo_kbn,
+        cominvoice_first_ymd, cominvoice_first_hms)
 );
 
 CREATE TABLE emktyohyo (
@@ -64,7 +65,8 @@ CREATE TABLE T021DelvDaysComments (
 
 CREATE TABLE T021DelvDaysExpArea (
     PslNum TEXT, ExcptnAreSNo TEXT, DlvPsbTimSltPeriodFlgPtn TEXT, DlvPsbPeriodString TEXT,
-    ExcptnAreAdr TEXT, RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT, PRIMARY KEY (PslNum, ExcptnAreSNo, RcdAplSttYmd)
+    ExcptnAreAdr TEXT, RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT,
+    PRIMARY KEY (PslNum, ExcptnAreSNo, RcdAplSttYmd)
 );
 
 CREATE TABLE T021ExciseRate (
@@ -96,7 +98,8 @@ CREATE TABLE T021PostalCodeList (
 
 CREATE TABLE T021PostalZone (
     MilDctNum TEXT, PslClsfctCod TEXT, PckPkgDlvDiv TEXT, InChrgCorCod TEXT, InChrgOBsCod TEXT,
-    RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT, PRIMARY KEY (MilDctNum, PslClsfctCod, PckPkgDlvDiv, RcdAplSttYmd)
+    RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT,
+    PRIMARY KEY (MilDctNum, PslClsfctCod, PckPkgDlvDiv, RcdAplSttYmd)
 );
 
 CREATE TABLE T021SortNo (
@@ -116,16 +119,19 @@ CREATE TABLE T030CliPreGrantPoMst (
 
 CREATE TABLE T030CmnCardInfoMst (
     EntCod TEXT, BEsCod TEXT, Dep001Cod TEXT, Dep002Cod TEXT, CrdFstIssYmd TEXT, CrdRIeYmd TEXT,
-    RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT, PRIMARY KEY (EntCod, BEsCod, Dep001Cod, Dep002Cod, RcdAplSttYmd)
+    RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT,
+    PRIMARY KEY (EntCod, BEsCod, Dep001Cod, Dep002Cod, RcdAplSttYmd)
 );
 
 CREATE TABLE T030CmnCompNameAddrMst (
-    EntCod TEXT, RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT, PRIMARY KEY (EntCod, RcdAplSttYmd)
+    EntCod TEXT, RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT,
+    PRIMARY KEY (EntCod, RcdAplSttYmd)
 );
 
 CREATE TABLE T030CmnCstmNameAddrMst (
     EntCod TEXT, BEsCod TEXT, DocSnTCliNme1 TEXT, BEsPslNum TEXT, BEsAdrString TEXT, RcdAplSttYmd TEXT,
-    RcdAplTmtYmd TEXT, PRIMARY KEY (EntCod, BEsCod, RcdAplSttYmd)
+    RcdAplTmtYmd TEXT,
+    PRIMARY KEY (EntCod, BEsCod, RcdAplSttYmd)
 );
 
 CREATE TABLE T030CmnDefpayCstmerMst (
@@ -140,7 +146,8 @@ CREATE TABLE T030CmnSpayCstmerMst (
 
 CREATE TABLE T040MTrcNoRangeSymCpy (
     TrcNumIdentyCod TEXT, NumPdtCod TEXT, TrcNumStt TEXT, TrcNumTmt TEXT, SymCpyUseDisapvFlg TEXT,
-    RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT, PRIMARY KEY (TrcNumIdentyCod, NumPdtCod, RcdAplSttYmd)
+    RcdAplSttYmd TEXT, RcdAplTmtYmd TEXT,
+    PRIMARY KEY (TrcNumIdentyCod, NumPdtCod, RcdAplSttYmd)
 );
 
 -- RcdAplSttYmd/RcdAplTmtYmd are used unqualified next to T070CodMst (T050YpkSiz.vb:41), so only
@@ -200,7 +207,10 @@ CREATE TABLE T070ConvrnPslClaCgoPdt (
     tsuiseki_no_shikibetsu_cd TEXT, no_shohin_cd TEXT, yuubin_bunrui_cd TEXT, label_print_shohin_cd TEXT,
     kamotsu_shohin_cd TEXT, tyui_cd TEXT, yubin_sbt_cd TEXT, tokusyu_tori_cd TEXT, RcdAplSttYmd TEXT,
     RcdAplTmtYmd TEXT, toroku_ymd TEXT, koshin_ymd TEXT, koshin_login_group_id TEXT,
-    PRIMARY KEY (yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt, yupack_oufuk_kbn, kukoriyo_kbn, leisure_kbn, over_25kg_kbn, haitatsu_zon_shiteiyubin_sbt, haitatsushitei_sbt, haitatsushitei_yobi_sbt, jigyoshoshishobako_kbn, daibiki_matome_kbn, yumail_spsiyo_kbn, RcdAplSttYmd)
+    PRIMARY KEY (yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt, yupack_oufuk_kbn,
+        kukoriyo_kbn, leisure_kbn, over_25kg_kbn, haitatsu_zon_shiteiyubin_sbt, haitatsushitei_sbt,
+        haitatsushitei_yobi_sbt, jigyoshoshishobako_kbn, daibiki_matome_kbn, yumail_spsiyo_kbn,
+        RcdAplSttYmd)
 );
 
 CREATE TABLE T070DefLdgShtMst (
@@ -348,7 +358,8 @@ CREATE TABLE T070DTplpcPlnTrxHer_1 (
     goirai_keisho_kbn TEXT, goirai_kokyaku_tel TEXT, goirai_mail1_adr TEXT, goirai_mail1_sbt TEXT,
     goirai_mail2_adr TEXT, goirai_mail2_sbt TEXT, goirai_niokurishiji_kbn TEXT, goirai_todokemail_kbn TEXT,
     goirai_todokehagaki_kbn TEXT, goirai_kokyaku_jis TEXT, goirai_customerbar_cd TEXT,
-    goirai_mailriyo_kbn TEXT, PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
+    goirai_mailriyo_kbn TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
 );
 
 CREATE TABLE T070DTplpcPlnTrxHer_2 (
@@ -370,7 +381,8 @@ CREATE TABLE T070DTplpcPlnTrxHer_2 (
     fukurosyuka_ymd TEXT, okurijyo_place_kbn TEXT, saki_com_member_id TEXT, saki_com_pc_id TEXT,
     saki_login_group_id TEXT, saki_login_user_id TEXT, saki_login_group_nm TEXT, saki_login_user_nm TEXT,
     saki_zip TEXT, saki_tel TEXT, saki_jis TEXT, saki_adr_banchi TEXT, saki_adr_gou TEXT, saki_adr_biru TEXT,
-    saki_okuri_inf_kbn TEXT, saki_okuri_inf_mail_adr TEXT, PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
+    saki_okuri_inf_kbn TEXT, saki_okuri_inf_mail_adr TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
 );
 
 CREATE TABLE T070DTplpcPlnTrxHer_3 (
@@ -403,7 +415,8 @@ CREATE TABLE T070DTplpcPlnTrxHer_3 (
     field_yobi03 TEXT, field_yobi04 TEXT, field_yobi05 TEXT, field_yobi06 TEXT, field_yobi07 TEXT,
     field_yobi08 TEXT, field_yobi09 TEXT, field_yobi10 TEXT, syuka_kibou_kbn TEXT, syuka_ymd TEXT,
     syuka_zon_kbn TEXT, shiten_renkei_kbn TEXT, cvs_hanbetsu_cd TEXT, cvs_gyosya_cd TEXT, cvs_cvs_cd TEXT,
-    cvs_tenpo_cd TEXT, PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
+    cvs_tenpo_cd TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
 );
 
 CREATE TABLE T070FormSetting (
@@ -479,12 +492,14 @@ CREATE TABLE T070MemberHndlngPlcLnkageDic (
     syu_com_pc_nm TEXT, syu_login_user_nm TEXT, syu_entry_nm TEXT, moto_com_member_nm TEXT,
     moto_com_pc_nm TEXT, moto_login_user_nm TEXT, ScrLstDspOrdNum INTEGER, PytClnHndlngPlcDiv TEXT,
     del_kbn TEXT,
-    PRIMARY KEY (com_member_id, com_pc_id, login_user_id, syu_com_member_id, syu_com_pc_id, syu_login_user_id, apl_stt_ymd)
+    PRIMARY KEY (com_member_id, com_pc_id, login_user_id, syu_com_member_id, syu_com_pc_id, syu_login_user_id,
+        apl_stt_ymd)
 );
 
 CREATE TABLE T070MemberLinDic (
     com_member_id TEXT, com_pc_id TEXT, login_user_id TEXT, apl_stt_ymd INTEGER, apl_tmt_ymd INTEGER,
-    far_mot_cd TEXT, PRIMARY KEY (com_member_id, com_pc_id, login_user_id, apl_stt_ymd)
+    far_mot_cd TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, login_user_id, apl_stt_ymd)
 );
 
 CREATE TABLE T070MemberPdtBchShpLnkageDic (
@@ -507,13 +522,15 @@ CREATE TABLE T070MenuSetting (
 );
 
 CREATE TABLE T070MsgMst (
-    message_id TEXT, message_nm TEXT, PRIMARY KEY (message_id)
+    message_id TEXT, message_nm TEXT,
+    PRIMARY KEY (message_id)
 );
 
 CREATE TABLE T070MstBkupRestore (
     com_member_id TEXT, com_pc_id TEXT, startup_backup_kbn TEXT, exit_backup_kbn TEXT, backup_path TEXT,
     hoji_date INTEGER, last_backup_ymd TEXT, toroku_ymd TEXT, koshin_ymd TEXT, koshin_login_group_id TEXT,
-    kosin_login_user_id TEXT, PRIMARY KEY (com_member_id, com_pc_id)
+    kosin_login_user_id TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id)
 );
 
 CREATE TABLE T070MstCndCaptur (
@@ -526,7 +543,8 @@ CREATE TABLE T070MstCndCaptur (
 CREATE TABLE T070MstConvrnCod (
     com_member_id TEXT, com_pc_id TEXT, login_group_id TEXT, login_user_id TEXT, filter_nm TEXT,
     exchange_code_sbt TEXT, henkanmae_cd TEXT, henkanato1_cd TEXT, ins_ymd TEXT, upd_ymd TEXT,
-    PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id, filter_nm, exchange_code_sbt, henkanmae_cd)
+    PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id, filter_nm, exchange_code_sbt,
+        henkanmae_cd)
 );
 
 CREATE TABLE T070MstConvrnDlvCla (
@@ -542,7 +560,8 @@ CREATE TABLE T070MstDefInpOupDbs (
 );
 
 CREATE TABLE T070MstKnrPrtNo (
-    comprint_no TEXT, PRIMARY KEY (comprint_no)
+    comprint_no TEXT,
+    PRIMARY KEY (comprint_no)
 );
 
 CREATE TABLE T070MstPrintrStg (
@@ -598,7 +617,8 @@ CREATE TABLE T070PdtMst (
 
 CREATE TABLE T070PodStg (
     com_member_id TEXT, com_pc_id TEXT, login_user_id TEXT, matome_use TEXT, daibiki_sokin_kbn TEXT,
-    del_kbn TEXT, PRIMARY KEY (com_member_id, com_pc_id, login_user_id)
+    del_kbn TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, login_user_id)
 );
 
 CREATE TABLE T070PrtLblCnfMst (
@@ -617,7 +637,8 @@ CREATE TABLE T070SepDefLdgShtMstBDw (
     break_kbn02 TEXT, item_map_nm03 TEXT, item_leteral03 TEXT, break_kbn03 TEXT, item_map_nm04 TEXT,
     item_leteral04 TEXT, font_nm TEXT, font_size TEXT, bold_kbn TEXT, underline_kbn TEXT, italic_kbn TEXT,
     ins_ymd TEXT, upd_ymd TEXT,
-    PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id, comreport_no, comprint_eda_no, group_no, group_eda_no)
+    PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id, comreport_no, comprint_eda_no,
+        group_no, group_eda_no)
 );
 
 CREATE TABLE T070SepDefLdgShtMstHer (
@@ -637,7 +658,8 @@ CREATE TABLE T070SysControl (
     com_member_id TEXT, com_pc_id TEXT, login_group_id TEXT, login_user_id TEXT, field1 TEXT, field2 TEXT,
     field3 TEXT, field4 TEXT, field5 TEXT, field6 TEXT, field7 TEXT, field8 TEXT, field9 TEXT, field10 TEXT,
     field11 TEXT, field12 TEXT, field13 TEXT, field14 TEXT, field15 TEXT, field16 TEXT, field17 TEXT,
-    field18 TEXT, PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id)
+    field18 TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id)
 );
 
 CREATE TABLE T070TaxStg (
@@ -700,7 +722,8 @@ CREATE TABLE T070TplDpcPlnTrxCnf_1 (
     hikikaekin_calc_sbt TEXT, sashidashi_zip TEXT, sashidashi_ken_jis TEXT, sashidashi_shiku_jis TEXT,
     chitai_kbn TEXT, kofu_sbt TEXT, kanyusya_nm TEXT, furikae_account TEXT, sogo_account TEXT,
     matome_sokin_amn NUMERIC, matome_sokin_kingaku NUMERIC, matome_kakikomi_ymd TEXT, matome_nyukin_ymd TEXT,
-    matome_keiri_ymd TEXT, matome_kessai_sbt TEXT, PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
+    matome_keiri_ymd TEXT, matome_kessai_sbt TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
 );
 
 CREATE TABLE T070TplDpcPlnTrxCnf_2 (
@@ -724,7 +747,8 @@ CREATE TABLE T070TplDpcPlnTrxCnf_2 (
     koshin_login_group_id TEXT, koshin_login_user_id TEXT, field_yobi01 TEXT, field_yobi02 TEXT,
     field_yobi03 TEXT, field_yobi04 TEXT, field_yobi05 TEXT, field_yobi06 TEXT, field_yobi07 TEXT,
     field_yobi08 TEXT, field_yobi09 TEXT, field_yobi10 TEXT, tax_rate_kbn TEXT, cvs_hanbetsu_cd TEXT,
-    cvs_gyosya_cd TEXT, cvs_cvs_cd TEXT, cvs_tenpo_cd TEXT, PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
+    cvs_gyosya_cd TEXT, cvs_cvs_cd TEXT, cvs_tenpo_cd TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, tpl_id)
 );
 
 CREATE TABLE T070TsuisekiNo (
@@ -736,26 +760,31 @@ CREATE TABLE T070TsuisekiNo (
 
 CREATE TABLE T070UsrLinMst (
     com_member_id TEXT, com_pc_id TEXT, login_user_id TEXT, login_group_id TEXT, LINE_information_kbn TEXT,
-    del_kbn TEXT, PRIMARY KEY (com_member_id, com_pc_id, login_user_id)
+    del_kbn TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, login_user_id)
 );
 
 CREATE TABLE T070VerInf (
     com_member_id TEXT, com_pc_id TEXT, ver_sbt TEXT, table_name TEXT, table_name_jp TEXT, download_ver TEXT,
-    update_ver TEXT, before_check_date TEXT, PRIMARY KEY (com_member_id, com_pc_id, ver_sbt, table_name)
+    update_ver TEXT, before_check_date TEXT,
+    PRIMARY KEY (com_member_id, com_pc_id, ver_sbt, table_name)
 );
 
 CREATE TABLE T070WrkTblFwdDat (
     machine_id TEXT, process_id TEXT, sort_seq INTEGER, value01 TEXT, value02 TEXT, value03 TEXT,
-    value04 TEXT, value05 TEXT, PRIMARY KEY (machine_id, process_id, sort_seq)
+    value04 TEXT, value05 TEXT,
+    PRIMARY KEY (machine_id, process_id, sort_seq)
 );
 
 -- The INSERT at T070WrkToggleState.vb:79 gives no column list: keep this column order.
 CREATE TABLE T070WrkToggleState (
-    machineId TEXT, pgId TEXT, controlNm TEXT, toggleState TEXT, PRIMARY KEY (machineId, pgId, controlNm)
+    machineId TEXT, pgId TEXT, controlNm TEXT, toggleState TEXT,
+    PRIMARY KEY (machineId, pgId, controlNm)
 );
 
 CREATE TABLE WorkTable (
-    WK_KEY TEXT, CONSTANT01 TEXT, PRIMARY KEY (WK_KEY, CONSTANT01)
+    WK_KEY TEXT, CONSTANT01 TEXT,
+    PRIMARY KEY (WK_KEY, CONSTANT01)
 );
 
 -- ---------------------------------------------------------------------------------------------

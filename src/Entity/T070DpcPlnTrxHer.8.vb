@@ -529,7 +529,7 @@ Namespace Entity
         Public Shared Sub UpdateTracking(ByVal dAccess As DataAccess, ByVal dt As DataTable, ByVal Kanri As String)
 
             Dim strsql As New StringBuilder
-            Dim dba As Query = Nothing
+            Dim dba As PreparedQuery = Nothing
             Dim strday$ = String.Empty    '日付文字列
             Dim strStatus$ = String.Empty ' ステータスコード
             Dim strHaiStatus$ = String.Empty    '廃止ステータスコード（節）
