@@ -147,6 +147,7 @@ Public Class Core
         Dim newsjis() As Byte
         Dim wstrAry() As Byte = sjis.GetBytes(argStr)
 
+        If argStartIndex + argLength > wstrAry.Length Then argLength = wstrAry.Length - argStartIndex
         If argLength >= wstrAry.Length Then
             Return argStr
         Else
@@ -227,7 +228,7 @@ Public Class Core
     Public Shared Function SubstringB(ByVal argStr As String, ByVal argStartIndex As Integer) As String
         Dim sjis As System.Text.Encoding = System.Text.Encoding.Unicode
         Dim b As Byte()
-        b = System.Text.Encoding.Convert(System.Text.Encoding.Unicode, System.Text.Encoding.Default, sjis.GetBytes(argStr))
+        b = sjis.GetBytes(argStr)
 
         Return SubstringB(argStr, argStartIndex, b.Length - argStartIndex)
     End Function
@@ -579,7 +580,7 @@ Public Class Core
                 Case "2"
                     '切り上げ
 
-                    In_Tax_Calc_R = Int((Kingaku * TaxRate) / (100 + TaxRate) + 0.999D)
+                    In_Tax_Calc_R = Decimal.Ceiling((Kingaku * TaxRate) / (100 + TaxRate))
 
             End Select
 

@@ -131,7 +131,7 @@ Namespace Utility
         ''' <returns>True:等価 False:等価ではない</returns>
         ''' <remarks> 結果を持つのか？　</remarks>
         Public Overloads Shared Operator =(ByVal text1 As String, ByVal text2 As LpcString) As Boolean
-            Return text1.Equals(text2)
+            Return text2.Equals(text1)
         End Operator
 
         ''' <summary>
@@ -153,7 +153,7 @@ Namespace Utility
         ''' <returns>True:不等価 False:不等価ではない</returns>
         ''' <remarks></remarks>
         Public Overloads Shared Operator <>(ByVal text1 As String, ByVal text2 As LpcString) As Boolean
-            Return Not text1.Equals(text2)
+            Return Not text2.Equals(text1)
         End Operator
 
         ''' <summary>

@@ -257,9 +257,7 @@ Namespace Utility
         ''' <param name="startIndex">使用する文字列部分文字列の開始文字位置。</param>
         ''' <returns></returns>
         Public Function Insert(ByVal index As Integer, ByVal text As String, ByVal startIndex As Integer) As LpcStringBuilder
-            ' The third argument goes to StringBuilder.Insert(Integer, String, Integer), where it
-            ' is the number of times text is inserted, not a start position.
-            _LpcStringBuilder.Insert(index, text, startIndex)
+            _LpcStringBuilder.Insert(index, text.Substring(startIndex))
             Return Me
         End Function
 

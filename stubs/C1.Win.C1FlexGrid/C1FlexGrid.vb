@@ -12,12 +12,12 @@
 '
 '   Name     Column name; a bound column shows the data column of that name (matched ignoring case).
 '   Caption  Header text. Optional, defaults to Name.
-'   Width    Width in pixels. Optional, empty keeps the DataGridView default (100).
+'   Width    Width in pixels, at least 5 (smaller is taken as 5). Optional, empty keeps the default (100).
 '   Visible  False or 0 hides the column. Optional, defaults to visible.
 '
 '   Example:  kokyaku_key_cd|顧客コード|100|True
 '             kokyaku_nm|名前|200
-'             kanri_no||0|False
+'             kanri_no||60|False
 '
 ' Setting ColumnInfo replaces all data columns. When a DataTable or DataView is bound, each column binds to
 ' the data column of its Name; a listed column without a data column stays empty. Data columns not listed

@@ -203,7 +203,7 @@ Namespace C1.Win.C1FlexGrid
             vc.HeaderText = caption
             vc.SortMode = DataGridViewColumnSortMode.Programmatic
             If width >= 0 Then
-                vc.Width = width
+                vc.Width = Math.Max(width, vc.MinimumWidth)
             End If
             vc.Visible = visible
             _grid.View.Columns.Add(vc)
@@ -226,13 +226,15 @@ Namespace C1.Win.C1FlexGrid
             SyncDisplayOrder()
         End Sub
 
-        ''' <summary>Shows the DataGridView columns in the order of this collection.</summary>
+        ''' <summary>
+        ''' Shows the DataGridView columns in the order of this collection. Mono's DataGridView renumbers
+        ''' DisplayIndex by sorting on it, with ties in no set order, so each column in turn is sent to the
+        ''' end with a DisplayIndex no column holds (Columns.Count).
+        ''' </summary>
         Private Sub SyncDisplayOrder()
-            Dim d As Integer = 0
             For Each c As Column In _list
                 If c.ViewColumn IsNot Nothing Then
-                    c.ViewColumn.DisplayIndex = d
-                    d += 1
+                    c.ViewColumn.DisplayIndex = _grid.View.Columns.Count
                 End If
             Next
         End Sub

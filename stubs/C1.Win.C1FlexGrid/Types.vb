@@ -10,8 +10,8 @@ Namespace C1.Win.C1FlexGrid
     End Enum
 
     Public Enum SelectionModeEnum
-        [Default] = 0
-        Row = 3
+        [Default]
+        Row
     End Enum
 
     <Flags()> _

@@ -291,12 +291,12 @@ Namespace C1.Win.C1TrueDBGrid
                     End If
                 End If
                 _view.DataSource = dv
+                If _view.Rows.Count > 0 AndAlso _view.CurrentCell Is Nothing AndAlso _view.Columns.Count > 0 Then
+                    _view.CurrentCell = _view.Rows(0).Cells(0)
+                End If
             Finally
                 _binding = False
             End Try
-            If _view.Rows.Count > 0 AndAlso _view.CurrentCell Is Nothing AndAlso _view.Columns.Count > 0 Then
-                _view.CurrentCell = _view.Rows(0).Cells(0)
-            End If
         End Sub
 
         Public ReadOnly Property Columns() As C1DataColumnCollection
