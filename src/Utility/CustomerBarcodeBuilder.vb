@@ -141,8 +141,8 @@ Namespace Utility
 			exceptionAddressList = T070SigStgMst.GetCodeList("54")
 			exceptionWordList = T070SigStgMst.GetCodeList("55")
 
-			' Each suffix is tried once per address, in this order. Only kanji numbers directly
-			' before one of these suffixes are converted to digits.
+			' Each suffix is tried in this order. Kanji numbers directly before one of these
+			' suffixes, and one at the end of the remainder, are converted to digits.
 			Dim list As New List(Of String)
 			list.Add("丁目")
 			list.Add("丁")
@@ -369,9 +369,8 @@ Namespace Utility
 				lclAdrNme = Regex.Replace(lclAdrNme, deleteWord, String.Empty)
 			Next
 
-			' The town name is split on 、 or ・ when at least one special-area entry is absent from
-			' it. With an empty special-area list, the name is kept whole.
-			If exceptionAddressList.AsEnumerable().Any(Function(row) lclAdrNme.IndexOf(row("CONSTANT01").ToString()) < 0) Then
+			' The town name is split on 、 or ・ unless it contains one of the special-area entries.
+			If exceptionAddressList.AsEnumerable().All(Function(row) lclAdrNme.IndexOf(row("CONSTANT01").ToString()) < 0) Then
 
 				' 町域名を"、"または"・"で分割する
 				searchWords = lclAdrNme.Split("、"c, "・"c)
@@ -382,8 +381,8 @@ Namespace Utility
 				searchWords = tmpStrArray
 			End If
 
-			' Each pass starts again from the full address, so replaceText ends up holding the
-			' result for the last search word only.
+			' Each pass starts again from the full address, and the first search word that removes
+			' something is kept.
 			Dim s As String
 			For Each s In searchWords
 				Dim targetChar As String = String.Empty
@@ -400,13 +399,15 @@ Namespace Utility
 				' 千代田区 and 丸の内 leaves "東京都１丁目２番". The prefecture later becomes a hyphen and is
 				' stripped. When nothing matches, the whole address is kept.
 				replaceText = Regex.Replace(value, targetChar, String.Empty)
+				If replaceText <> value Then Exit For
 			Next
 
-			' RightToLeft picks the last kanji number before the suffix, so "二十三番" becomes "23番".
-			' Regex.Replace then rewrites every occurrence of that same text.
+			' RightToLeft takes each kanji number before the suffix, from the last one back, so
+			' "二十三番" becomes "23番" and "一の二の" becomes "1の2の". Each is rewritten at its own
+			' position, so the positions of the matches to its left stay valid.
 			For Each numSuffix As String In numberSuffixList
 
-				Dim valueMatch As Match = Regex.Match( _
+				For Each valueMatch As Match In Regex.Matches( _
 									replaceText _
 									, String.Concat( _
 										KANJI_NUM_REG_PATTERN2 & "+" _
@@ -424,14 +425,21 @@ Namespace Utility
 					' Numbers that fail the place-value check stay in kanji and later turn into
 					' hyphens.
 					If TryExchangeKanjiNumToArabicNum(targetText, exchangedText) Then
-						replaceText = Regex.Replace(replaceText, targetMatchText, String.Concat(exchangedText, numSuffix))
+						replaceText = replaceText.Remove(valueMatch.Index, valueMatch.Length).Insert(valueMatch.Index, String.Concat(exchangedText, numSuffix))
 					End If
 
 				End If
+				Next
 			Next
 
 			' 両端の全空白を除去
 			replaceText = replaceText.Trim()
+			' A kanji number at the end, after the last suffix ("三番地の五"), is converted too.
+			Dim lastMatch As Match = Regex.Match(replaceText, KANJI_NUM_REG_PATTERN2 & "+$")
+			Dim lastText As String = String.Empty
+			If lastMatch.Success AndAlso TryExchangeKanjiNumToArabicNum(lastMatch.Value, lastText) Then
+				replaceText = replaceText.Substring(0, lastMatch.Index) & lastText
+			End If
 			' 全角→半角(アラビア数字)
 			replaceText = ExchangeNumberWideToNarrow(replaceText, NumberReplaceType.Arabic)
 			' アルファベットの全角→半角

@@ -71,7 +71,7 @@ Namespace Utility
                 If String.IsNullOrEmpty(SystemContext.LoginGroupID.Trim) Then
                     params.login_group_id = String.Empty.PadRight(30, "Z"c)
                 Else
-                    params.login_group_id = SystemContext.LoginUserID
+                    params.login_group_id = SystemContext.LoginGroupID
                 End If
                 params.login_user_id = SystemContext.LoginUserID
                 params.yubin_sbt = Core.ReplaceNullValueAsString(tran.Rows(0)("yubin_sbt"), String.Empty).Trim
