@@ -313,4 +313,24 @@ Public Class ShipmentPlanTests
         Assert.Equal(3, TestDb.Query("SELECT * FROM T070CndSummary WHERE login_user_id = 'J38U2' AND login_group_id = 'G38'").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub CndSummary_WithoutFormNo_ListsOnlyFormsWithAnActiveLabel()
+        Dim keys As String = "'" & TestDb.MemberId & "', '" & TestDb.PcId & "', '" & TestDb.GroupId & "', 'J38U3'"
+        TestDb.Exec("INSERT INTO T070CndSummary (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, shuyaku_kbn) VALUES (" & keys & ", 'J38S1', '1')",
+                    "INSERT INTO T070CndSummary (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, shuyaku_kbn) VALUES (" & keys & ", 'J38S2', '1')",
+                    "INSERT INTO T070DefLdgShtMst (comprint_no, report_type_nm) VALUES ('J38S1', 'Form 1')",
+                    "INSERT INTO T070DefLdgShtMst (comprint_no, report_type_nm) VALUES ('J38S2', 'Form 2')",
+                    "INSERT INTO T070PrtLblCnfMst (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, comprint_eda_no, use_kbn) VALUES (" & keys & ", 'J38S1', 0, '1')",
+                    "INSERT INTO T070PrtLblCnfMst (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, comprint_eda_no, use_kbn) VALUES (" & keys & ", 'J38S2', 0, '0')")
+        Dim saved As String = Jp.Pelrora.LabelPrintClient.Z01I01V01.Configuration.SystemContext.LoginUserID
+        Jp.Pelrora.LabelPrintClient.Z01I01V01.Configuration.SystemContext.LoginUserID = "J38U3"
+        Try
+            Dim rows As DataTable = T070CndSummary.GetCndSummaryData("", "")
+            Assert.Equal(1, rows.Rows.Count)
+            Assert.Equal("J38S1", rows.Rows(0)("comprint_no"))
+        Finally
+            Jp.Pelrora.LabelPrintClient.Z01I01V01.Configuration.SystemContext.LoginUserID = saved
+        End Try
+    End Sub
+
 End Class

@@ -385,8 +385,8 @@ Namespace Entity
             sql.Append(" select ")
 
             If haiZonKbn = "0" Then
-                sql.Append("     DelvryDayNumClaNrm as DelvryDayNum")
-                sql.Append("    ,NrmDelvryDayNum as DelvryDayNumCot")
+                sql.Append("     NrmDelvryDayNum as DelvryDayNum")
+                sql.Append("    ,DelvryDayNumClaNrm as DelvryDayNumCot")
                 sql.Append("    ,'' as DelvryDayNumBackupTxt1")
                 sql.Append("    ,'' as DelvryDayNumBackupTxt2")
                 sql.Append(" from T021DelvDaysCatNmCode")

@@ -226,8 +226,8 @@ Namespace Entity
 
             Dim sql As New StringBuilder
             Dim query As PreparedQuery = Nothing
-            ' The value returned is this string, which is what gets placed into the caller's WHERE
-            ' clause.
+            ' The latest apl_tmt_ymd of the member and PC, placed into the caller's WHERE clause.
+            ' With no row it stays the column name, which matches any row (and there is none).
             Dim result As String = "apl_tmt_ymd"
 
             sql.AppendLine("SELECT ")
@@ -244,8 +244,10 @@ Namespace Entity
                 ' GetFirstRow is followed straight away by .Item, so this line depends on a row
                 ' coming back. An aggregate MAX with no GROUP BY returns exactly one row, holding
                 ' NULL when nothing matches.
-                If GetString(query.GetFirstRow().Item("apl_tmt_ymd1")) = String.Empty Then
+                Dim maxYmd As String = GetString(query.GetFirstRow().Item("apl_tmt_ymd1"))
+                If maxYmd = String.Empty Then
                 Else
+                    result = maxYmd
                 End If
 
 

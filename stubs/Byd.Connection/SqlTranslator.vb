@@ -4,7 +4,8 @@
 '   -> tsql_convert('type', x[, style]); GETDATE() - n -> GETDATE(-n); SELECT [DISTINCT] TOP n -> LIMIT n;
 '   a + b -> tsql_add(a, b) (joins two texts, adds otherwise); UPDATE t SET .. FROM t JOIN u ON c WHERE w
 '   -> UPDATE t SET .. FROM u WHERE (c) AND (w); WITH(XLOCK, HOLDLOCK) table hints dropped;
-'   SET LOCK_TIMEOUT n -> the instance's lock wait; @@version; [db].sys.database_files.
+'   SET LOCK_TIMEOUT n -> the instance's lock wait; @@version; [db].sys.database_files;
+'   [name   ] -> [name] (SQL Server ignores trailing blanks in names).
 ' LEN, GETDATE and SERVERPROPERTY are SQLite functions of their own name (SqlFunctions).
 Imports System.Collections.Generic
 Imports System.Text
@@ -98,7 +99,10 @@ Namespace Byd.Connection
                     Dim close As Char = If(c = "["c, "]"c, """"c)
                     pos = s.IndexOf(close, pos + 1)
                     pos = If(pos < 0, s.Length, pos + 1)
-                    list.Add(New Tok(K.Ident, s.Substring(start, pos - start)))
+                    Dim name As String = s.Substring(start, pos - start)
+                    ' SQL Server ignores trailing blanks in a name: [col   ] is col.
+                    If c = "["c AndAlso name.EndsWith("]") Then name = "[" & name.Substring(1, name.Length - 2).TrimEnd() & "]"
+                    list.Add(New Tok(K.Ident, name))
                 ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso pos + 1 < s.Length AndAlso Char.IsDigit(s(pos + 1))) Then
                     While pos < s.Length AndAlso (Char.IsDigit(s(pos)) OrElse s(pos) = "."c)
                         pos += 1

@@ -1,0 +1,145 @@
+Imports Xunit
+Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
+Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
+
+''' <summary>J41 settings tables.</summary>
+Public Class SettingsTableTests
+    Implements IDisposable
+
+    Private Const M As String = "E2SETTNG"
+    Private Const P As String = "E2P"
+
+    Public Sub New()
+        TestDb.Init()
+        SystemContext.ComMemberID = M
+        SystemContext.ComPcID = P
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each t As String In {"T070SysControl", "T070MstBkupRestore", "T070PodStg", "T070VerInf", "T070MstCndCaptur",
+                                 "T070MstStgInpOupHer", "T070SepDefLdgShtMstHer", "T070MenuSetting"}
+            TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & M & "'")
+        Next
+        TestDb.Exec("DELETE FROM T070FormSetting WHERE form_id = 'E2FORM'",
+                    "DELETE FROM T070DispColumnChange WHERE pgid = 'E2PG'",
+                    "DELETE FROM T070WrkToggleState WHERE pgId = 'E2PG'",
+                    "DELETE FROM T070SigStgMst WHERE CODE_NO LIKE 'E2%'",
+                    "DELETE FROM T070TaxStg WHERE RcdAplSttYmd IN ('19000101', '19000102')")
+        TestDb.Init()
+    End Sub
+
+    Private Shared Function Col(ByVal dt As DataTable, ByVal column As String) As String()
+        Dim list As New List(Of String)
+        For Each r As DataRow In dt.Rows
+            list.Add(CStr(r(column)).Trim())
+        Next
+        Return list.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub FormSetting_And_MenuSetting_ButtonsInPanelOrder()
+        TestDb.Exec("INSERT INTO T070FormSetting (form_id, object_kbn, menu_kbn, button_panel_id, sort, button_nm) VALUES ('E2FORM', '1', '1', 'P2', 1, 'c')",
+                    "INSERT INTO T070FormSetting (form_id, object_kbn, menu_kbn, button_panel_id, sort, button_nm) VALUES ('E2FORM', '1', '1', 'P1', 2, 'b')",
+                    "INSERT INTO T070FormSetting (form_id, object_kbn, menu_kbn, button_panel_id, sort, button_nm) VALUES ('E2FORM', '1', '1', 'P1', 1, 'a')",
+                    "INSERT INTO T070MenuSetting VALUES ('E2SETTNG', 'E2P', '1', '1', 'm2', 'MENU', 1, 'P', 2)",
+                    "INSERT INTO T070MenuSetting VALUES ('E2SETTNG', 'E2P', '1', '1', 'm1', 'MENU', 1, 'P', 1)",
+                    "INSERT INTO T070MenuSetting VALUES ('E2SETTNG', 'E2P', '1', '1', 'x', 'OTHER', 1, 'P', 0)")
+        Assert.Equal({"a", "b", "c"}, Col(T070FormSetting.GetMenuButtonData("E2FORM"), "button_nm"))
+        Assert.Equal({"m1", "m2"}, Col(T070MenuSetting.GetMenuButtonData("1", "MENU"), "button_nm"))
+    End Sub
+
+    <Fact>
+    Public Sub DispColumnChange_And_ToggleState_SaveAndReadBack()
+        Dim access = Connection.ConnectionUtility.GetDataAccessAlone()
+        Try
+            T070DispColumnChange.DelData(access, "E2PG", "G")
+            T070DispColumnChange.InsertData(access, New T070DispColumnChange.DispColum With {.pgid = "E2PG", .gridnm = "G", .columnnm = "second", .sort = 10, .display = "1"})
+            T070DispColumnChange.InsertData(access, New T070DispColumnChange.DispColum With {.pgid = "E2PG", .gridnm = "G", .columnnm = "first", .sort = 9, .display = "0"})
+        Finally
+            access.Close()
+        End Try
+        Assert.Equal({"first", "second"}, Col(T070DispColumnChange.GetColumns("E2PG", "G"), "columnnm"))
+
+        T070WrkToggleState.SaveToggleState("E2PG", "btn", True)
+        Assert.True(T070WrkToggleState.GetToggleState("E2PG", "btn"))
+        T070WrkToggleState.SaveToggleState("E2PG", "btn", False)
+        Assert.False(T070WrkToggleState.GetToggleState("E2PG", "btn"))
+    End Sub
+
+    <Fact>
+    Public Sub SysControl_BkupRestore_VerInf_WriteAndRead()
+        T070SysControl.InsertDefaultData(M, P, TestDb.GroupId, TestDb.UserId)
+        Assert.Equal(0, T070SysControl.GetHoujiDays())
+        Assert.NotNull(T070SysControl.FindByPrimaryKey())
+
+        T070MstBkupRestore.InsertData(New Hashtable From {{"startup_backup_kbn", "1"}, {"exit_backup_kbn", "0"}, {"backup_path", "C:\bk"}, {"hoji_date", 7}})
+        T070MstBkupRestore.UpdateData(New Hashtable From {{"hoji_date", 9}}, True)
+        Dim bk As DataRow = T070MstBkupRestore.FindByPrimaryKey()
+        Assert.Equal("C:\bk", bk("backup_path"))
+        Assert.Equal(9L, CLng(bk("hoji_date")))
+        Assert.False(IsDBNull(bk("last_backup_ymd")))
+
+        TestDb.Exec("INSERT INTO T070VerInf VALUES ('E2SETTNG', 'E2P', '01', 'T1', 'table', '1', '1', NULL)")
+        Dim access = Connection.ConnectionUtility.GetDataAccessAlone()
+        Try
+            T070VerInf.UpdateBeforeCheckDate(access, "01", "T1", "table")
+        Finally
+            access.Close()
+        End Try
+        Dim checkedAt As String = CStr(TestDb.Query("SELECT before_check_date FROM T070VerInf WHERE com_member_id = 'E2SETTNG'").Rows(0)(0))
+        Assert.Equal(DateTime.Now.ToString("yyyyMMdd"), checkedAt.Substring(0, 8))
+    End Sub
+
+    <Fact>
+    Public Sub SigStgMst_TaxStg_PodStg_ValidRowsOnly()
+        TestDb.Exec("INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT09, CONSTANT10) VALUES ('13', 'E2A', 'low', '900000001', '900000999', '20000101', '99991231')",
+                    "INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT09, CONSTANT10) VALUES ('13', 'E2B', 'high', '900001000', '900009999', '20000101', '99991231')",
+                    "INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT09, CONSTANT10) VALUES ('13', 'E2C', 'old', '900001000', '900009999', '20000101', '20101231')",
+                    "INSERT INTO T070TaxStg VALUES ('19000101', '99991231')",
+                    "INSERT INTO T070TaxStg VALUES ('19000102', '19001231')",
+                    "INSERT INTO T070PodStg VALUES ('E2SETTNG', 'E2P', 'U01', '1', '0', '0')")
+        Assert.Equal("high", T070SigStgMst.GetShinainshizei_kingaku(900001500D)("CONSTANT01"))
+        Assert.Equal("low", T070SigStgMst.GetShinainshizei_kingaku(900000999D)("CONSTANT01"))
+        Assert.Equal(1, T070TaxStg.GetTaxRate().Select("RcdAplSttYmd LIKE '1900%'").Length)
+        Assert.True(T070PodStg.GetMatomeUse())
+        TestDb.Exec("UPDATE T070PodStg SET del_kbn = '1' WHERE com_member_id = 'E2SETTNG'")
+        Assert.False(T070PodStg.GetMatomeUse())
+    End Sub
+
+    <Fact>
+    Public Sub ImportSettings_WrittenFromCaptionsAndReadBack()
+        Dim cnd As New DataTable
+        For Each c As String In {"com_member_id", "com_pc_id", "login_group_id", "login_user_id", "filter_nm", "seq_no", "cnt_limit", "ins_ymd"}
+            cnd.Columns.Add(c)
+        Next
+        cnd.Rows.Add("", "", "", "", "F1", "10", "5", "2024/01/01")
+        cnd.Rows.Add("", "", "", "", "F1", "9", "", "2024/01/01")
+        Dim her As New DataTable
+        For Each c As String In {"com_member_id", "com_pc_id", "login_group_id", "login_user_id", "data_nm", "display_seq"}
+            her.Columns.Add(c)
+        Next
+        her.Rows.Add("", "", "", "", "D1", "10")
+        her.Rows.Add("", "", "", "", "D2", "9")
+        Dim access = Connection.ConnectionUtility.GetDataAccessAlone()
+        Try
+            T070MstCndCaptur.UpdateData(access, cnd, "F1")
+            T070MstStgInpOupHer.UpdateData(access, her)
+        Finally
+            access.Close()
+        End Try
+        Dim rows As DataTable = T070MstCndCaptur.GetMstCndCapturData("F1")
+        Assert.Equal({"9", "10"}, Col(rows, "seq_no"))
+        Assert.True(IsDBNull(rows.Rows(0)("cnt_limit")))
+        ' display_seq is a number: 10 is the largest, not "9".
+        Assert.Equal(CInt(TestDb.Query("SELECT MAX(display_seq) FROM T070MstStgInpOupHer").Rows(0)(0)), T070MstStgInpOupHer.GetMaxDisplaySeq())
+        Assert.True(T070MstStgInpOupHer.GetMaxDisplaySeq() >= 10)
+    End Sub
+
+    <Fact>
+    Public Sub SepDefLdgShtMstHer_NextNumbers()
+        TestDb.Exec("INSERT INTO T070SepDefLdgShtMstHer (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, comprint_eda_no, copy_no) VALUES ('E2SETTNG', 'E2P', 'G01', 'U01', 'R1', 9, 0)",
+                    "INSERT INTO T070SepDefLdgShtMstHer (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, comprint_eda_no, copy_no) VALUES ('E2SETTNG', 'E2P', 'G01', 'U01', 'R1', 10, 3)")
+        Assert.Equal({"11", "4"}, T070SepDefLdgShtMstHer.GetMaxPrintEdaNo("R1").Take(2).ToArray())
+    End Sub
+
+End Class
