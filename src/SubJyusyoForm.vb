@@ -378,7 +378,7 @@ Public Class SubJyusyoForm
         pr.D62AzaChoumeNme = GetReplaceString(Utility.Core.ReplaceNullValueAsString(dr("D62AzaChoumeNme"), ""))
         pr.AllPfcSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr("AllPfcSglBytKanNme"), "")
         pr.D40CtyDivWadTwnVlgSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr("D40CtyDivWadTwnVlgSglBytKanNme"), "")
-        pr.LclAdrSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr("D40CtyDivWadTwnVlgSglBytKanNme"), "")
+        pr.LclAdrSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr("LclAdrSglBytKanNme"), "")
         pr.InChrgOBsPslNum = Utility.Core.ReplaceNullValueAsString(dr("InChrgOBsPslNum"), "")
         pr.InChrgOBsNme = Utility.Core.ReplaceNullValueAsString(dr("InChrgOBsNme"), "")
         pr.BEsPrvMilBoxDiv = Utility.Core.ReplaceNullValueAsString(dr("BEsPrvMilBoxDiv"), "")

@@ -228,7 +228,7 @@ Partial Public Class SubJyusyoForm2
         rtnRow.D62AzaChoumeNme = Utility.Core.ReplaceNullValueAsString(dr.Item("D62AzaChoumeNme"), "")
         rtnRow.AllPfcSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr.Item("AllPfcSglBytKanNme"), "")
         rtnRow.D40CtyDivWadTwnVlgSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr.Item("D40CtyDivWadTwnVlgSglBytKanNme"), "")
-        rtnRow.LclAdrSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr.Item("D40CtyDivWadTwnVlgSglBytKanNme"), "")
+        rtnRow.LclAdrSglBytKanNme = Utility.Core.ReplaceNullValueAsString(dr.Item("LclAdrSglBytKanNme"), "")
         rtnRow.InChrgOBsPslNum = Utility.Core.ReplaceNullValueAsString(dr.Item("InChrgOBsPslNum"), "")
         rtnRow.InChrgOBsNme = Utility.Core.ReplaceNullValueAsString(dr.Item("InChrgOBsNme"), "")
         rtnRow.BEsPrvMilBoxDiv = Utility.Core.ReplaceNullValueAsString(dr.Item("BEsPrvMilBoxDiv"), "")

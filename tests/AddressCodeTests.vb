@@ -1,4 +1,6 @@
 Imports System.Collections.Generic
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
@@ -44,7 +46,8 @@ Public Class AddressCodeTests
                     "DELETE FROM T070SigStgMst WHERE SYS_CODE_ID IN ('54', '55') AND CODE_NO LIKE 'AC%'",
                     "DELETE FROM T021Office WHERE CorCod = 'ACT'",
                     "DELETE FROM T021SortNo WHERE PslNum LIKE '996%'",
-                    "DELETE FROM T030CmnCardInfoMst WHERE EntCod = 'E1234'")
+                    "DELETE FROM T030CmnCardInfoMst WHERE EntCod = 'E1234'",
+                    "DELETE FROM T021AddressKajo WHERE AdrCod = '01101000000'")
         For Each t As String In New String() {"T070DpcPlnTrxHer_1", "T070DpcPlnTrxHer_2", "T070MemberLinDic", "T070MemberFarDic", "T070MemberFarPdtDic"}
             TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & Member & "'")
         Next
@@ -283,6 +286,39 @@ Public Class AddressCodeTests
         Assert.Equal("1150045", office.OBsPslNum)
         Assert.Equal("東京都北区赤羽１－１", office.OBsAdr)
         Assert.Null(JISUtility.GetYubingyoJis("該当なしテスト").OBsNme)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertJisToZip_DialogReturnsChosenRow()
+        ' The bridge places the address in 札幌市中央区 (01101...), the dialog lists that city's rows
+        ' and OK returns the selected one.
+        TestDb.Exec("INSERT INTO T021PostalCodeList (PslNum, PslNumSNo, RcdAplSttYmd, RcdAplTmtYmd, AllPfcNme, D20CtyDivWadTwnVlgNme, LclAdrNme, BEsPrvMilBoxDiv, LrgLotPslNumNotPbnFlg) VALUES ('9960101', '1', '19900101', '99991231', '北海道', '札幌市中央区', '北一条西', '1', '0')",
+                    "INSERT INTO T021AddressKajo (AdrCod, AllPfcCod, CtyDivWadTwnVlgCod, AllPfcNme, CtyDivWadTwnVlgNme, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('01101000000', '01', '101', '北海道', '札幌市中央区', '19900101', '99991231')")
+        Dim listed As Integer = -1
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If TypeOf f Is SubJyusyoForm Then
+                        timer.Stop()
+                        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = CType(f.Controls.Find("frgGrid", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
+                        listed = grid.Rows.Count - 1
+                        If grid.RowSel < 1 Then
+                            f.DialogResult = DialogResult.Cancel
+                        Else
+                            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.Controls.Find("cmdOK", True)(0), New Object() {EventArgs.Empty})
+                        End If
+                        Exit For
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        Dim row As T021PostalCodeList.PostalRow = JISUtility.ConvertJisToZip("北海道札幌市中央区", "北一条西２丁目", "")
+        timer.Dispose()
+
+        Assert.Equal(1, listed)
+        Assert.Equal("9960101", row.PslNum)
+        Assert.Equal("北一条西", row.LclAdrNme)
     End Sub
 
 #End Region

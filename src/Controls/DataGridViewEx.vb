@@ -173,9 +173,9 @@ Namespace Controls
             Me.CommitData()
             Dim lst As New ArrayList
             Dim dt As DataTable = CType(bsData.DataSource, DataTable)
-            ' The filter names the column chkbox as written, not CheckBoxName. Rows come back in
-            ' the current view order, so the key list follows the displayed order.
-            Dim selectRows() As DataRow = dt.Select("chkbox = True", dt.DefaultView.Sort)
+            ' Rows come back in the current view order, so the key list follows the displayed
+            ' order.
+            Dim selectRows() As DataRow = dt.Select(_colCheckNm & " = True", dt.DefaultView.Sort)
 
             For Each row As DataRow In selectRows
                 ' Keys are returned as strings, the same form SetSelectRows compares against.
@@ -277,14 +277,13 @@ Namespace Controls
 
                 ' Adds a second sort key in the same direction so rows with equal values keep a
                 ' repeatable order. For example, sorting NAME descending in Goods mode gives "NAME
-                ' DESC,GOODS_CODE DESC". Order and Result always use the constant KEYNUM, whatever
-                ' KeyName holds.
+                ' DESC,GOODS_CODE DESC". Order and Result use the KeyName column.
                 Select Case _mode
                     Case TYPE_VIEW_MODE.Order, TYPE_VIEW_MODE.Result
 
                         'キーカラムでソートしない場合を考慮
-                        If sortKey <> COL_KEY_NM Then
-                            order = order & "," & COL_KEY_NM
+                        If sortKey <> _colKeyNm Then
+                            order = order & "," & _colKeyNm
                             If Dir = ListSortDirection.Descending Then
                                 order = order & " DESC"
                             End If
@@ -357,7 +356,7 @@ Namespace Controls
         Public Sub GetCheckLog()
 
             Dim dt As DataTable = CType(bsData.DataSource, DataTable)
-            Dim selectRows() As DataRow = dt.Select("chkbox = True", dt.DefaultView.Sort)
+            Dim selectRows() As DataRow = dt.Select(_colCheckNm & " = True", dt.DefaultView.Sort)
 
             For Each row As DataRow In selectRows
 

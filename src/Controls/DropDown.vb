@@ -128,8 +128,8 @@ Namespace Controls
                     Case Convert.ToInt32(Keys.Down) '（下矢印キー）
                         If Not Me.DroppedDown Then
                             '―― ドロップダウンリストが表示されていない場合
-                            If Me.KeyDownUpEvent IsNot Nothing Then
-                                RaiseEvent KeyDownUp(Me, New KeyEventArgs(Keys.Down))
+                            If Me.KeyDownDownEvent IsNot Nothing Then
+                                RaiseEvent KeyDownDown(Me, New KeyEventArgs(Keys.Down))
                             End If
                             Return True
                         End If

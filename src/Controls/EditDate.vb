@@ -69,11 +69,9 @@ Namespace Controls
                 Return Me.Text
             End Get
             Set(ByVal value As Object)
-                ' A DateTime is written as a full year, month and day whatever DateFormat is. That
-                ' length matches none of the digit-only cases in FormatDate, so the text is only
-                ' parsed and kept as is.
+                ' A DateTime is written in the form DateFormat shows.
                 If value.GetType.Equals(GetType(DateTime)) Then
-                    Me.Text = CDate(value).ToString("yyyy/MM/dd")
+                    Me.Text = CDate(value).ToString(Choose(m_ZDateFormat - 1, "yyyy/MM/dd", "yy/MM/dd", "yyyy/MM", "yy/MM"))
                 Else
                     Me.Text = CStr(value)
                 End If
@@ -310,13 +308,13 @@ Namespace Controls
                     ' given to a two-digit year come from that culture.
                     Date.Parse(strValidDate2)
                 End If
+                Me.m_IsDateERR = False
 
                 '問題ないので、何もしない
 
             Catch
                 ' The Text setter also calls this while unfocused. An invalid value set from code
-                ' therefore shows the same warning, clears the text and leaves the flag set for
-                ' the next OnValidating.
+                ' therefore shows the same warning and clears the text.
                 strDate = String.Empty
                 '元々のテキストボックスに入っていた値が有効な値でない場合
                 '画面側でなんらかのメッセージングにより、ユーザーに警告するしてフォーカスを外す

@@ -95,13 +95,13 @@ Namespace Controls
             ' Re-checks the whole text, so pasted or assigned text obeys the same rules as typed
             ' keys. Rejected characters are dropped, and the text is cut at the first character
             ' that would push the Core.Encoding byte count past MaxLength; MaxLength 0 means no
-            ' byte limit.
+            ' byte limit. A ReadOnly box keeps every character of assigned text.
             Dim _array() As Char = Me.Text.ToCharArray
             Dim _txt As String = String.Empty
             Dim _len As Int32
             Dim I As Char
             For Each I In _array
-                If HandleText(I) Then
+                If HandleText(I) And Not MyBase.ReadOnly Then
                     Continue For
                 Else
                     _len = Core.Encoding.GetBytes(_txt & I.ToString).Length

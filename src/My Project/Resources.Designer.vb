@@ -23,6 +23,42 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property Search() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Search"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Calendar() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Calendar"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Column() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Column"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Message() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Message"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Printer() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Printer"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Quit() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Quit"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
     End Module
 
 End Namespace
