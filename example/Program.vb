@@ -11,6 +11,8 @@ Public Module Program
     <STAThread>
     Public Sub Main()
         Application.EnableVisualStyles()
+        ' The product runs on Japanese Windows: byte counts (Core.LpcLengthB) follow the ja-JP code page.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
         CreateDatabaseIfMissing()
 
         If Not SystemContext.Initialize() Then

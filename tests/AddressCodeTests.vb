@@ -1,5 +1,4 @@
 Imports System.Collections.Generic
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
@@ -295,26 +294,16 @@ Public Class AddressCodeTests
         TestDb.Exec("INSERT INTO T021PostalCodeList (PslNum, PslNumSNo, RcdAplSttYmd, RcdAplTmtYmd, AllPfcNme, D20CtyDivWadTwnVlgNme, LclAdrNme, BEsPrvMilBoxDiv, LrgLotPslNumNotPbnFlg) VALUES ('9960101', '1', '19900101', '99991231', '北海道', '札幌市中央区', '北一条西', '1', '0')",
                     "INSERT INTO T021AddressKajo (AdrCod, AllPfcCod, CtyDivWadTwnVlgCod, AllPfcNme, CtyDivWadTwnVlgNme, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('01101000000', '01', '101', '北海道', '札幌市中央区', '19900101', '99991231')")
         Dim listed As Integer = -1
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms
-                    If TypeOf f Is SubJyusyoForm Then
-                        timer.Stop()
-                        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = CType(f.Controls.Find("frgGrid", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
-                        listed = grid.Rows.Count - 1
-                        If grid.RowSel < 1 Then
-                            f.DialogResult = DialogResult.Cancel
-                        Else
-                            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.Controls.Find("cmdOK", True)(0), New Object() {EventArgs.Empty})
-                        End If
-                        Exit For
-                    End If
-                Next
-            End Sub
-        timer.Start()
-        Dim row As T021PostalCodeList.PostalRow = JISUtility.ConvertJisToZip("北海道札幌市中央区", "北一条西２丁目", "")
-        timer.Dispose()
+        Dim row As T021PostalCodeList.PostalRow
+        WhileShown(Of SubJyusyoForm)(Sub() row = JISUtility.ConvertJisToZip("北海道札幌市中央区", "北一条西２丁目", ""),
+                                     Sub(f)
+                                         listed = RowCount(f) - 1
+                                         If Ctl(Of C1.Win.C1FlexGrid.C1FlexGridBase)(f, "frgGrid").RowSel < 1 Then
+                                             f.DialogResult = DialogResult.Cancel
+                                         Else
+                                             Click(f, "cmdOK")
+                                         End If
+                                     End Sub)
 
         Assert.Equal(1, listed)
         Assert.Equal("9960101", row.PslNum)

@@ -59,38 +59,39 @@ Public Class BusinessTests
         Return data
     End Function
 
-    <Fact>
-    Public Sub GetDaibikiKbnStandard_Consolidated2_Otherwise1()
+    Private Delegate Function DaibikiKbnGetter(ByVal data As T070DpcPlnTrxHer.T070DpcPlnTrxData, ByRef product As DataRow, ByRef far As DataTable, ByRef kbn As String) As Boolean
+
+    ' Both members' shipments through getKbn with the COD rows in place: the consolidated member's kind
+    ' is "2", the other's "1". Gives the product row found for the consolidated member.
+    Private Function DaibikiKbnsOfBothMembers(ByVal getKbn As DaibikiKbnGetter) As DataRow
         AddCodRows()
         Try
             Dim product As DataRow = Nothing
             Dim far As DataTable = Nothing
             Dim kbn As String = Nothing
-            Assert.True(BizCommon.GetDaibikiKbnStandard(Shipment("BZM00001"), product, far, kbn))
+            Assert.True(getKbn(Shipment("BZM00001"), product, far, kbn))
             Assert.Equal("2", kbn)
-            Assert.Equal("BZ001", product("label_print_shohin_cd"))
-            Assert.True(BizCommon.GetDaibikiKbnStandard(Shipment("BZM00002"), product, far, kbn))
+            Dim consolidated As DataRow = product
+            Assert.True(getKbn(Shipment("BZM00002"), product, far, kbn))
             Assert.Equal("1", kbn)
+            Return consolidated
         Finally
             RemoveCodRows()
         End Try
+    End Function
+
+    <Fact>
+    Public Sub GetDaibikiKbnStandard_Consolidated2_Otherwise1()
+        Dim product As DataRow = DaibikiKbnsOfBothMembers(
+            Function(data As T070DpcPlnTrxHer.T070DpcPlnTrxData, ByRef p As DataRow, ByRef f As DataTable, ByRef k As String) BizCommon.GetDaibikiKbnStandard(data, p, f, k))
+        Assert.Equal("BZ001", product("label_print_shohin_cd"))
     End Sub
 
     <Fact>
     Public Sub BizCommonEx_GetDaibikiKbnStandard_Consolidated2_Otherwise1()
-        AddCodRows()
-        Try
-            Dim biz As New BizCommonEx()
-            Dim product As DataRow = Nothing
-            Dim far As DataTable = Nothing
-            Dim kbn As String = Nothing
-            Assert.True(biz.GetDaibikiKbnStandard(Shipment("BZM00001"), product, far, kbn))
-            Assert.Equal("2", kbn)
-            Assert.True(biz.GetDaibikiKbnStandard(Shipment("BZM00002"), product, far, kbn))
-            Assert.Equal("1", kbn)
-        Finally
-            RemoveCodRows()
-        End Try
+        Dim biz As New BizCommonEx()
+        DaibikiKbnsOfBothMembers(
+            Function(data As T070DpcPlnTrxHer.T070DpcPlnTrxData, ByRef p As DataRow, ByRef f As DataTable, ByRef k As String) biz.GetDaibikiKbnStandard(data, p, f, k))
     End Sub
 
     ' Limits of code list 56: rows 3/4 for consolidated ("2"), 6/7 otherwise; 4 and 7 with the security option.
@@ -149,7 +150,7 @@ Public Class BusinessTests
             ' The last number closes the range (valid until yesterday); then the range is exhausted.
             Assert.Equal(0, TsuisekiNoProvider.GetOkurijyoNo(1, "BZM00001", "BZ501", ConnStr(), SystemContext.SqlType.SqlServer, nos))
             Assert.Equal(New String() {"00010021"}, nos.ToArray())
-            Assert.Equal(DateTime.Today.AddDays(-1).ToString("yyyyMMdd"), Range()("comyukokigen_ymd"))
+            Assert.Equal(TestDb.Today8(-1), Range()("comyukokigen_ymd"))
             Assert.Equal(-1, TsuisekiNoProvider.GetOkurijyoNo(1, "BZM00001", "BZ501", ConnStr(), SystemContext.SqlType.SqlServer, nos))
         Finally
             TestDb.Exec("DELETE FROM emktyohyo WHERE comprint_no = 'BZ501'",
@@ -210,7 +211,7 @@ Public Class BusinessTests
     <Fact>
     Public Sub BackUpDatabase_StartSkipsAndEndReplacesTheDaysBackup()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "bz-backup-" & Guid.NewGuid().ToString("N"))
-        Dim earlier As String = Path.Combine(folder, DateTime.Today.ToString("yyyyMMdd") & "000000_{0}_" & SystemContext.MachineId & ".zip")
+        Dim earlier As String = Path.Combine(folder, TestDb.Today8() & "000000_{0}_" & SystemContext.MachineId & ".zip")
         Directory.CreateDirectory(folder)
         File.WriteAllText(String.Format(earlier, "START"), "")
         File.WriteAllText(String.Format(earlier, "END"), "")

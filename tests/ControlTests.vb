@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
@@ -15,27 +14,6 @@ Public Class ControlTests
         TestDb.Init()
     End Sub
 
-    ''' <summary>A form holding the control, as a calling program places it.</summary>
-    Private Shared Function Place(ByVal ParamArray ctls As Control()) As Form
-        Dim f As New Form
-        f.Controls.AddRange(ctls)
-        f.CreateControl()
-        For Each c As Control In ctls
-            c.CreateControl()
-        Next
-        Return f
-    End Function
-
-    Private Shared Sub CallProtected(ByVal target As Object, ByVal name As String, ByVal arg As Object)
-        Dim t As Type = target.GetType()
-        Dim m As MethodInfo = Nothing
-        While m Is Nothing
-            m = t.GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly, Nothing, New Type() {arg.GetType()}, Nothing)
-            t = t.BaseType
-        End While
-        m.Invoke(target, New Object() {arg})
-    End Sub
-
     ''' <summary>Types keys: each goes through the box's OnKeyPress, and an unhandled one is inserted at the caret.</summary>
     Private Shared Sub Type(ByVal tb As TextBox, ByVal keys As String)
         For Each ch As Char In keys
@@ -50,38 +28,6 @@ Public Class ControlTests
     Private Shared Function KeyDown(ByVal ctl As Control, ByVal key As Keys) As Boolean
         Dim msg As Message = Message.Create(ctl.Handle, WM_KEYDOWN, New IntPtr(CInt(key)), IntPtr.Zero)
         Return ctl.PreProcessMessage(msg)
-    End Function
-
-    ''' <summary>
-    ''' Runs action and closes the MessageBox it shows from a timer that ticks inside the box's modal loop.
-    ''' Returns the caption and message seen, or Nothing when no box was shown.
-    ''' </summary>
-    Private Shared Function CatchMessageBox(ByVal action As Action) As String
-        Dim seen As String = Nothing
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
-                                    If f.GetType().Name = "MessageBoxForm" Then
-                                        Dim texts As New List(Of String)
-                                        texts.Add(f.Text)
-                                        For Each fi As FieldInfo In f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
-                                            If fi.FieldType Is GetType(String) Then texts.Add(CStr(fi.GetValue(f)))
-                                        Next
-                                        seen = String.Join("|", texts)
-                                        tm.Stop()
-                                        f.Close()
-                                        Exit For
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Try
-            action()
-        Finally
-            tm.Stop()
-            tm.Dispose()
-        End Try
-        Return seen
     End Function
 
     ' ---- J21 text entry ----
@@ -184,7 +130,7 @@ Public Class ControlTests
         Dim ed As New EditDate With {.DateFormat = NH_DateTimeFormat.YYYYMM}
         Using f As Form = Place(ed)
             Dim e As New System.ComponentModel.CancelEventArgs()
-            Dim seen As String = CatchMessageBox(Sub()
+            Dim seen As String = MessageOf(Sub()
                                                      ed.SelectedText = "202413"
                                                      CallProtected(ed, "OnValidating", e)
                                                  End Sub)
@@ -199,7 +145,7 @@ Public Class ControlTests
     Public Sub EditDate_ValidDateAfterBadAssignmentIsNotCancelled()
         Dim ed As New EditDate With {.DateFormat = NH_DateTimeFormat.YYYYMMDD}
         Using f As Form = Place(ed)
-            Assert.NotNull(CatchMessageBox(Sub() ed.Text = "20240230"))
+            Assert.NotNull(MessageOf(Sub() ed.Text = "20240230"))
             Assert.Equal("", ed.Text)
             ed.Text = "20240229"
             Dim e As New System.ComponentModel.CancelEventArgs()
@@ -221,7 +167,7 @@ Public Class ControlTests
             ed.Focus()
             Assert.Equal("202401", ed.Text)
             Dim e As New System.ComponentModel.CancelEventArgs()
-            Assert.Null(CatchMessageBox(Sub() CallProtected(ed, "OnValidating", e)))
+            Assert.Null(MessageOf(Sub() CallProtected(ed, "OnValidating", e)))
             Assert.False(e.Cancel)
             Assert.Equal("2024/01", ed.Text)
         End Using

@@ -12,10 +12,6 @@ Public Class DataAccessTests
         TestDb.Init()
     End Sub
 
-    Private Shared Function Today8() As String
-        Return DateTime.Now.ToString("yyyyMMdd")
-    End Function
-
     <Fact>
     Public Sub TextForms_NPrefixPlusLeftRightLenIsnull()
         Dim row As DataRow = TestDb.Query(
@@ -46,9 +42,9 @@ Public Class DataAccessTests
             " CONVERT(int, CONVERT(varchar(20), GETDATE() - 1, 112)) AS y," &
             " CONVERT(varchar(20), convert(datetime2, N'2024/01/15 10:20:30', 120), 120) AS t," &
             " CONVERT(date, GETDATE()) AS today, Convert(Decimal(10), N'0012') AS dec").Rows(0)
-        Assert.Equal(Today8(), row("d8"))
-        Assert.Equal(CLng(Today8()), row("i"))
-        Assert.Equal(CLng(DateTime.Now.AddDays(-1).ToString("yyyyMMdd")), row("y"))
+        Assert.Equal(TestDb.Today8(), row("d8"))
+        Assert.Equal(CLng(TestDb.Today8()), row("i"))
+        Assert.Equal(CLng(TestDb.Today8(-1)), row("y"))
         Assert.Equal("2024-01-15 10:20:30", row("t"))
         Assert.Equal(DateTime.Today, Byd.Connection.DBHelper.GetDateTime(row("today")))
         Assert.Equal(12L, row("dec"))
@@ -56,12 +52,12 @@ Public Class DataAccessTests
 
     <Fact>
     Public Sub Convert112Filter_PicksRowsValidTodayNotExpired()
-        Dim yesterday As String = DateTime.Now.AddDays(-1).ToString("yyyyMMdd")
-        Dim tomorrow As String = DateTime.Now.AddDays(1).ToString("yyyyMMdd")
+        Dim yesterday As String = TestDb.Today8(-1)
+        Dim tomorrow As String = TestDb.Today8(1)
         TestDb.Exec("DELETE FROM T030CmnSpayCstmerMst WHERE EntCod LIKE 'UT_DA%'",
                     "INSERT INTO T030CmnSpayCstmerMst (EntCod, BEsCod, PodCrcUtlFlg, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('UT_DA1', '1', '1', '20000101', '99991231')",
                     "INSERT INTO T030CmnSpayCstmerMst (EntCod, BEsCod, PodCrcUtlFlg, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('UT_DA2', '1', '1', '20000101', '" & yesterday & "')",
-                    "INSERT INTO T030CmnSpayCstmerMst (EntCod, BEsCod, PodCrcUtlFlg, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('UT_DA3', '1', '1', '" & Today8() & "', '" & Today8() & "')",
+                    "INSERT INTO T030CmnSpayCstmerMst (EntCod, BEsCod, PodCrcUtlFlg, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('UT_DA3', '1', '1', '" & TestDb.Today8() & "', '" & TestDb.Today8() & "')",
                     "INSERT INTO T030CmnSpayCstmerMst (EntCod, BEsCod, PodCrcUtlFlg, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('UT_DA4', '1', '1', '" & tomorrow & "', '99991231')")
         Dim dt As DataTable = TestDb.Query(
             "SELECT DT.EntCod FROM T030CmnSpayCstmerMst DT WHERE DT.EntCod LIKE N'UT_DA%'" &

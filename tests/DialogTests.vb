@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
@@ -25,85 +24,6 @@ Public Class DialogTests
                     "DELETE FROM T021PostalCodeList WHERE PslNum IN ('9990001', '9990002', '9980001')",
                     "DELETE FROM T070SigStgMst WHERE SYS_CODE_ID = '55' AND CODE_NO = 'D1'")
     End Sub
-
-#Region "driving a modal dialog"
-
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
-
-    ''' <summary>Runs act on the open form of type T once show() has it on screen; a form act leaves open is closed.</summary>
-    Friend Shared Function Drive(Of T As Form)(ByVal show As Func(Of DialogResult), ByVal act As Action(Of T)) As DialogResult
-        Dim err As Exception = Nothing
-        Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub(s, e)
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                If f Is Nothing OrElse Not f.Visible Then Return
-                                tm.Stop()
-                                Try
-                                    act(f)
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                                If f.DialogResult = DialogResult.None Then f.Close()
-                            End Sub
-        tm.Start()
-        Dim r As DialogResult = show()
-        tm.Dispose()
-        If err IsNot Nothing Then Throw New Xunit.Sdk.XunitException(err.ToString())
-        Return r
-    End Function
-
-    ''' <summary>A control of the form (the designer's Friend fields are not visible from here).</summary>
-    Friend Shared Function Ctl(Of T)(ByVal frm As Object, ByVal name As String) As T
-        Return DirectCast(frm.GetType().GetProperty(name, Flags).GetValue(frm, Nothing), T)
-    End Function
-
-    ''' <summary>Raises a control's Click as a click of the user does.</summary>
-    Friend Shared Sub Click(ByVal frm As Object, ByVal name As String)
-        GetType(Control).GetMethod("OnClick", Flags).Invoke(Ctl(Of Control)(frm, name), New Object() {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>Puts the grid's cursor on a data row.</summary>
-    Friend Shared Sub SelectRow(ByVal frm As Object, ByVal row As Integer)
-        Ctl(Of C1.Win.C1FlexGrid.C1FlexGridBase)(frm, "frgGrid").Select(row, 1, row, 1)
-    End Sub
-
-    ''' <summary>Double-clicks a data row of the grid.</summary>
-    Friend Shared Sub DoubleClickRow(ByVal frm As Object, ByVal row As Integer)
-        Dim g = Ctl(Of C1.Win.C1FlexGrid.C1FlexGridBase)(frm, "frgGrid")
-        g.Select(row, 1, row, 1)
-        Dim rc As Drawing.Rectangle = g.GetCellRect(row, 1, True)
-        GetType(Control).GetMethod("OnMouseDoubleClick", Flags).Invoke(g, New Object() {New MouseEventArgs(MouseButtons.Left, 2, rc.X + 2, rc.Y + 2, 0)})
-    End Sub
-
-    ''' <summary>Grid cell text of a data row and column name.</summary>
-    Friend Shared Function Cell(ByVal frm As Object, ByVal row As Integer, ByVal col As String) As String
-        Return CStr(Ctl(Of C1.Win.C1FlexGrid.C1FlexGridBase)(frm, "frgGrid")(row, col))
-    End Function
-
-    Friend Shared Function RowCount(ByVal frm As Object) As Integer
-        Return Ctl(Of C1.Win.C1FlexGrid.C1FlexGridBase)(frm, "frgGrid").Rows.Count
-    End Function
-
-    ''' <summary>Runs act, which shows a message box; returns the box's caption and text after closing it.</summary>
-    Friend Shared Function MessageOf(ByVal act As Action) As String
-        Dim text As String = Nothing
-        Dim tm As New System.Windows.Forms.Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub(s, e)
-                                Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "MessageBoxForm")
-                                If f Is Nothing Then Return
-                                tm.Stop()
-                                Dim body As String = f.GetType().GetFields(Flags).Where(Function(x) x.FieldType Is GetType(String)) _
-                                    .Select(Function(x) CStr(x.GetValue(f))).FirstOrDefault(Function(v) Not String.IsNullOrEmpty(v) AndAlso v <> f.Text)
-                                text = f.Text & ":" & body
-                                f.Close()
-                            End Sub
-        tm.Start()
-        act()
-        tm.Dispose()
-        Return text
-    End Function
-
-#End Region
 
 #Region "J6 WaitingForm, J7 PrintPreviewForm"
 
@@ -176,17 +96,12 @@ Public Class DialogTests
         AtcRows()
         Dim row As T070AtcMst.ProductRow
         Dim dlg As New SubAtcMstForm
-        Dim listed As New List(Of String)
+        Dim listed As List(Of String) = Nothing
         Dim r = Drive(Of SubAtcMstForm)(Function() dlg.showSubDialog(row),
                                         Sub(f)
                                             Ctl(Of TextBox)(f, "txtkiji_cd").Text = "DLG"
                                             Ctl(Of TextBox)(f, "txtkiji_nm").Text = "テスト"
-                                            Click(f, "btnSearch")
-                                            For i As Integer = 1 To RowCount(f) - 1
-                                                listed.Add(Cell(f, i, "kiji_cd") & " " & Cell(f, i, "code_nm"))
-                                            Next
-                                            SelectRow(f, 2)
-                                            Click(f, "btnSelect")
+                                            listed = SearchAndSelectSecond(f, "kiji_cd", "code_nm")
                                         End Sub)
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal({"DLG01 ダイアログ分類", "DLG02 ダイアログ分類"}, listed)
@@ -199,18 +114,7 @@ Public Class DialogTests
     Public Sub SubAtcMstForm_NoMatchSelectsNothingAndCancelReturnsNothing()
         AtcRows()
         Dim row As T070AtcMst.ProductRow
-        Dim rows As Integer, msg As String = Nothing
-        Dim r = Drive(Of SubAtcMstForm)(Function() New SubAtcMstForm().showSubDialog(row),
-                                        Sub(f)
-                                            Ctl(Of TextBox)(f, "txtkiji_cd").Text = "DLGZ"
-                                            Click(f, "btnSearch")
-                                            rows = RowCount(f)
-                                            msg = MessageOf(Sub() Click(f, "btnSelect"))
-                                            Click(f, "btnCancel")
-                                        End Sub)
-        Assert.Equal(DialogResult.Cancel, r)
-        Assert.Equal(1, rows)
-        Assert.Equal("エラー:記事が選択されていません。", msg)
+        AssertSearchFindsNothing(Of SubAtcMstForm)(Function() New SubAtcMstForm().showSubDialog(row), "txtkiji_cd", "DLGZ", "エラー:記事が選択されていません。")
         Assert.Null(row.kiji_cd)
     End Sub
 
@@ -226,18 +130,13 @@ Public Class DialogTests
                     "INSERT INTO T070CliMst (com_member_id, com_pc_id, login_group_id, login_user_id, kokyaku_long_seq, kokyaku_otodoke_sbt, kokyaku1_nm, kokyaku2_nm, kokyaku_tel, kokyaku_key_cd, kokyaku_adr1, del_kbn) VALUES ('M0000001', 'P01', ' ', 'U01', '93', '0', 'ダイアログ', '三郎', '0311110003', 'DLG03', '京都府', '0')")
         Dim row As T070CliMst.ProductRow
         Dim caption As String = Nothing, title As String = Nothing
-        Dim listed As New List(Of String)
+        Dim listed As List(Of String) = Nothing
         Dim r = Drive(Of SubCliMstForm)(Function() New SubCliMstForm("2").showSubDialog(row),
                                         Sub(f)
                                             title = f.Text
                                             caption = Ctl(Of C1.Win.C1FlexGrid.C1FlexGridBase)(f, "frgGrid").Rows(0).Item("kokyaku_key_cd")
                                             Ctl(Of TextBox)(f, "txtkokyaku_nm").Text = "ダイアログ"
-                                            Click(f, "btnSearch")
-                                            For i As Integer = 1 To RowCount(f) - 1
-                                                listed.Add(Cell(f, i, "kokyaku_key_cd") & " " & Cell(f, i, "kokyaku_nm"))
-                                            Next
-                                            SelectRow(f, 2)
-                                            Click(f, "btnSelect")
+                                            listed = SearchAndSelectSecond(f, "kokyaku_key_cd", "kokyaku_nm")
                                         End Sub)
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal("お届け先検索", title)
@@ -250,18 +149,7 @@ Public Class DialogTests
     <Fact>
     Public Sub SubCliMstForm_NoMatchSelectsNothingAndCancelReturnsNothing()
         Dim row As T070CliMst.ProductRow
-        Dim rows As Integer, msg As String = Nothing
-        Dim r = Drive(Of SubCliMstForm)(Function() New SubCliMstForm("0").showSubDialog(row),
-                                        Sub(f)
-                                            Ctl(Of TextBox)(f, "txtkokyaku_nm").Text = "該当なしの名前"
-                                            Click(f, "btnSearch")
-                                            rows = RowCount(f)
-                                            msg = MessageOf(Sub() Click(f, "btnSelect"))
-                                            Click(f, "btnCancel")
-                                        End Sub)
-        Assert.Equal(DialogResult.Cancel, r)
-        Assert.Equal(1, rows)
-        Assert.Equal("エラー:顧客が選択されていません。", msg)
+        AssertSearchFindsNothing(Of SubCliMstForm)(Function() New SubCliMstForm("0").showSubDialog(row), "txtkokyaku_nm", "該当なしの名前", "エラー:顧客が選択されていません。")
         Assert.Null(row.kokyaku_key_cd)
     End Sub
 
@@ -273,8 +161,7 @@ Public Class DialogTests
     Public Sub SubDateForm_PickingADateClosesWithIt()
         Dim dlg As New SubDateForm
         Dim r = Drive(Of SubDateForm)(Function() dlg.ShowDialog(),
-                                      Sub(f) GetType(MonthCalendar).GetMethod("OnDateSelected", Flags).Invoke(Ctl(Of MonthCalendar)(f, "claCalendar"),
-                                                 New Object() {New DateRangeEventArgs(#12/24/2026#, #12/24/2026#)}))
+                                      Sub(f) CallProtected(Ctl(Of MonthCalendar)(f, "claCalendar"), "OnDateSelected", New DateRangeEventArgs(#12/24/2026#, #12/24/2026#)))
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal(#12/24/2026#, dlg.SelectDate)
         Assert.Equal(DialogResult.Cancel, Drive(Of SubDateForm)(Function() New SubDateForm().ShowDialog(), Sub(f) f.Close()))
@@ -334,12 +221,10 @@ Public Class DialogTests
     Public Sub SubJyusyoForm_PostalCodeSearchListsMatchesAndOkReturnsTheRow()
         PostalRows()
         Dim dlg As New SubJyusyoForm(SubJyusyoForm.SEARCH_TYPE.YUBIAN, "999")
-        Dim listed As New List(Of String)
+        Dim listed As List(Of String) = Nothing
         Dim r = Drive(Of SubJyusyoForm)(Function() dlg.ShowDialog(),
                                         Sub(f)
-                                            For i As Integer = 1 To RowCount(f) - 1
-                                                listed.Add(Cell(f, i, "PslNum") & " " & Cell(f, i, "Jyusho"))
-                                            Next
+                                            listed = ListRows(f, "PslNum", "Jyusho")
                                             SelectRow(f, 2)
                                             Click(f, "cmdOK")
                                         End Sub)

@@ -4,9 +4,8 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
-Imports D = jp.pelrora.LabelPrintClient.Z01I01V01.Tests.DialogTests
 
-''' <summary>The dialogs J15-J20 (see DialogTests for the way they are driven).</summary>
+''' <summary>The dialogs J15-J20, driven as DialogTests drives them (FormDriver).</summary>
 Public Class DialogTests2
     Implements IDisposable
 
@@ -35,7 +34,7 @@ Public Class DialogTests2
         For i As Integer = 1 To 400
             Dim f As SubKanshiMsgForm = Popup()
             If f IsNot Nothing AndAlso f IsNot other AndAlso f.IsHandleCreated AndAlso f.Visible Then
-                text = CStr(f.Invoke(New Func(Of String)(Function() D.Ctl(Of Control)(f, "lblKanshiMessage").Text)))
+                text = CStr(f.Invoke(New Func(Of String)(Function() Ctl(Of Control)(f, "lblKanshiMessage").Text)))
                 Return f
             End If
             Thread.Sleep(25)
@@ -60,7 +59,7 @@ Public Class DialogTests2
         Assert.False(second.Visible)
         Assert.Equal("2026/12/14 10:00 に 5 件のデータを受信しました。", text)
 
-        third.Invoke(New Action(Sub() D.Click(third, "FunctionButton1")))
+        third.Invoke(New Action(Sub() Click(third, "FunctionButton1")))
         For i As Integer = 1 To 200
             If Popup() Is Nothing Then Exit For
             Thread.Sleep(25)
@@ -82,15 +81,15 @@ Public Class DialogTests2
                     "INSERT INTO T070PdtMst (com_member_id, com_pc_id, login_group_id, login_user_id, shohin_cd, shohin_nm, del_kbn) VALUES ('M0000001', 'P01', 'G01', 'U01', 'DLGSET1', 'ダイアログセット', '0')")
         Dim dlg As New SubNameSelForm(SubNameSelForm.DIALOG_TYPE.SET_SHOHIN)
         Dim title As String = Nothing, hits As Integer
-        Dim r = D.Drive(Of SubNameSelForm)(Function() dlg.ShowDialog(),
+        Dim r = Drive(Of SubNameSelForm)(Function() dlg.ShowDialog(),
                                            Sub(f)
                                                title = f.Text
                                                Dim at As Integer = 0
-                                               For i As Integer = 1 To D.RowCount(f) - 1
-                                                   If D.Cell(f, i, "code") = "DLGSET1" Then at = i : hits += 1
+                                               For i As Integer = 1 To RowCount(f) - 1
+                                                   If Cell(f, i, "code") = "DLGSET1" Then at = i : hits += 1
                                                Next
-                                               D.SelectRow(f, at)
-                                               D.Click(f, "btnSelect")
+                                               SelectRow(f, at)
+                                               Click(f, "btnSelect")
                                            End Sub)
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal("セット商品コード", title)
@@ -105,13 +104,11 @@ Public Class DialogTests2
                     "INSERT INTO T070GrpDlivryPlcMst (com_member_id, com_pc_id, login_group_id, login_user_id, todoke_group_cd, todoke_group_nm, sort_seq, kokyaku_long_cd, del_kbn) VALUES ('M0000001', 'P01', ' ', 'U01', 'DLGG1', 'ダイアロググループ', 1, 'K1', '0')",
                     "INSERT INTO T070GrpDlivryPlcMst (com_member_id, com_pc_id, login_group_id, login_user_id, todoke_group_cd, todoke_group_nm, sort_seq, kokyaku_long_cd, del_kbn) VALUES ('M0000001', 'P01', ' ', 'U01', 'DLGG1', 'ダイアロググループ', 2, 'K2', '0')")
         Dim dlg As New SubNameSelForm(SubNameSelForm.DIALOG_TYPE.TODOKE_GROUP)
-        Dim listed As New List(Of String)
-        Dim r = D.Drive(Of SubNameSelForm)(Function() dlg.ShowDialog(),
+        Dim listed As List(Of String) = Nothing
+        Dim r = Drive(Of SubNameSelForm)(Function() dlg.ShowDialog(),
                                            Sub(f)
-                                               For i As Integer = 1 To D.RowCount(f) - 1
-                                                   listed.Add(D.Cell(f, i, "code") & " " & D.Cell(f, i, "name"))
-                                               Next
-                                               D.Click(f, "btnCancel")
+                                               listed = ListRows(f, "code", "name")
+                                               Click(f, "btnCancel")
                                            End Sub)
         Assert.Equal(DialogResult.Cancel, r)
         Assert.Equal(1, listed.Where(Function(x) x = "DLGG1 ダイアロググループ").Count())
@@ -129,13 +126,11 @@ Public Class DialogTests2
                     "INSERT INTO T070PdtMst (com_member_id, com_pc_id, login_group_id, login_user_id, shohin_cd, shohin_nm, shohin_kn, del_kbn) VALUES ('M0000001', 'P01', ' ', 'U01', 'DLGP2', 'ダイアログ商品2', 'ﾀﾞｲｱﾛｸﾞ2', '0')",
                     "INSERT INTO T070PdtMst (com_member_id, com_pc_id, login_group_id, login_user_id, shohin_cd, shohin_nm, shohin_kn, del_kbn) VALUES ('M0000001', 'P01', ' ', 'U01', 'DLGP3', '他の商品', 'ﾎｶ', '0')")
         Dim row As T070PdtMst.ProductRow
-        Dim listed As New List(Of String)
-        Dim r = D.Drive(Of SubPdtMstForm)(Function() New SubPdtMstForm().showSubDialog(row, "ダイアログ商品"),
+        Dim listed As List(Of String) = Nothing
+        Dim r = Drive(Of SubPdtMstForm)(Function() New SubPdtMstForm().showSubDialog(row, "ダイアログ商品"),
                                           Sub(f)
-                                              For i As Integer = 1 To D.RowCount(f) - 1
-                                                  listed.Add(D.Cell(f, i, "shohin_cd") & " " & D.Cell(f, i, "shohin_nm"))
-                                              Next
-                                              D.DoubleClickRow(f, 2)
+                                              listed = ListRows(f, "shohin_cd", "shohin_nm")
+                                              DoubleClickRow(f, 2)
                                           End Sub)
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal({"DLGP1 ダイアログ商品1", "DLGP2 ダイアログ商品2"}, listed)
@@ -146,18 +141,7 @@ Public Class DialogTests2
     <Fact>
     Public Sub SubPdtMstForm_NoMatchSelectsNothingAndCancelReturnsNothing()
         Dim row As T070PdtMst.ProductRow
-        Dim rows As Integer, msg As String = Nothing
-        Dim r = D.Drive(Of SubPdtMstForm)(Function() New SubPdtMstForm().showSubDialog(row),
-                                          Sub(f)
-                                              D.Ctl(Of TextBox)(f, "txtshohin_cd").Text = "DLGZZ"
-                                              D.Click(f, "btnSearch")
-                                              rows = D.RowCount(f)
-                                              msg = D.MessageOf(Sub() D.Click(f, "btnSelect"))
-                                              D.Click(f, "btnCancel")
-                                          End Sub)
-        Assert.Equal(DialogResult.Cancel, r)
-        Assert.Equal(1, rows)
-        Assert.Equal("エラー:商品が選択されていません。", msg)
+        AssertSearchFindsNothing(Of SubPdtMstForm)(Function() New SubPdtMstForm().showSubDialog(row), "txtshohin_cd", "DLGZZ", "エラー:商品が選択されていません。")
         Assert.Null(row.shohin_cd)
     End Sub
 
@@ -170,15 +154,15 @@ Public Class DialogTests2
         Dim installed As DataTable = T070MstPrintrStg.GetPrinterList()
         Dim row As T070MstPrintrStg.ProductRow
         Dim rows As Integer, msg As String = Nothing
-        Dim r = D.Drive(Of SubPrinterForm)(Function() New SubPrinterForm().showSubDialog(row),
+        Dim r = Drive(Of SubPrinterForm)(Function() New SubPrinterForm().showSubDialog(row),
                                            Sub(f)
-                                               rows = D.RowCount(f)
+                                               rows = RowCount(f)
                                                If rows > 1 Then
-                                                   D.SelectRow(f, 1)
-                                                   D.Click(f, "btnSelect")
+                                                   SelectRow(f, 1)
+                                                   Click(f, "btnSelect")
                                                Else
-                                                   msg = D.MessageOf(Sub() D.Click(f, "btnSelect"))
-                                                   D.Click(f, "btnCancel")
+                                                   msg = MessageOf(Sub() Click(f, "btnSelect"))
+                                                   Click(f, "btnCancel")
                                                End If
                                            End Sub)
         Assert.Equal(installed.Rows.Count + 1, rows)
@@ -216,16 +200,11 @@ Public Class DialogTests2
     Public Sub SubTodokesakiForm_SearchListsTheNewestMatchesUpToTheLimitAndSelectReturnsOne()
         HistoryRows("2")
         Dim dlg As New SubTodokesakiForm
-        Dim listed As New List(Of String)
-        Dim r = D.Drive(Of SubTodokesakiForm)(Function() dlg.ShowDialog(),
+        Dim listed As List(Of String) = Nothing
+        Dim r = Drive(Of SubTodokesakiForm)(Function() dlg.ShowDialog(),
                                               Sub(f)
-                                                  D.Ctl(Of TextBox)(f, "txtKokyaku_nm").Text = "履歴"
-                                                  D.Click(f, "btnSearch")
-                                                  For i As Integer = 1 To D.RowCount(f) - 1
-                                                      listed.Add(D.Cell(f, i, "todoke_kokyaku_key_cd") & " " & D.Cell(f, i, "kokyaku_nm"))
-                                                  Next
-                                                  D.SelectRow(f, 2)
-                                                  D.Click(f, "btnSelect")
+                                                  Ctl(Of TextBox)(f, "txtKokyaku_nm").Text = "履歴"
+                                                  listed = SearchAndSelectSecond(f, "todoke_kokyaku_key_cd", "kokyaku_nm")
                                               End Sub)
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal({"DK3 履歴3様", "DK2 履歴2様"}, listed)
@@ -238,18 +217,7 @@ Public Class DialogTests2
     Public Sub SubTodokesakiForm_WithoutItsSettingsRowSearchesNothingAndCancelReturnsNothing()
         HistoryRows(Nothing)
         Dim dlg As New SubTodokesakiForm
-        Dim rows As Integer, msg As String = Nothing
-        Dim r = D.Drive(Of SubTodokesakiForm)(Function() dlg.ShowDialog(),
-                                              Sub(f)
-                                                  D.Ctl(Of TextBox)(f, "txtKokyaku_nm").Text = "履歴"
-                                                  D.Click(f, "btnSearch")
-                                                  rows = D.RowCount(f)
-                                                  msg = D.MessageOf(Sub() D.Click(f, "btnSelect"))
-                                                  D.Click(f, "btnCancel")
-                                              End Sub)
-        Assert.Equal(DialogResult.Cancel, r)
-        Assert.Equal(1, rows)
-        Assert.Equal("エラー:お届け先が選択されていません。", msg)
+        AssertSearchFindsNothing(Of SubTodokesakiForm)(Function() dlg.ShowDialog(), "txtKokyaku_nm", "履歴", "エラー:お届け先が選択されていません。")
         Assert.Null(dlg.RirekiData.todoke_kokyaku_key_cd)
     End Sub
 
@@ -270,14 +238,12 @@ Public Class DialogTests2
     Public Sub SubYubingyoForm_NameSearchListsOfficesAndOkReturnsOneWithItsAddress()
         OfficeRows()
         Dim dlg As New SubYubingyoForm("ダイアログ")
-        Dim listed As New List(Of String)
-        Dim r = D.Drive(Of SubYubingyoForm)(Function() dlg.ShowDialog(),
+        Dim listed As List(Of String) = Nothing
+        Dim r = Drive(Of SubYubingyoForm)(Function() dlg.ShowDialog(),
                                             Sub(f)
-                                                For i As Integer = 1 To D.RowCount(f) - 1
-                                                    listed.Add(D.Cell(f, i, "OfficeName") & " " & D.Cell(f, i, "OfficeZip"))
-                                                Next
-                                                D.SelectRow(f, listed.IndexOf("ダイアログ東郵便局 9990012") + 1)
-                                                D.Click(f, "cmdOK")
+                                                listed = ListRows(f, "OfficeName", "OfficeZip")
+                                                SelectRow(f, listed.IndexOf("ダイアログ東郵便局 9990012") + 1)
+                                                Click(f, "cmdOK")
                                             End Sub)
         Assert.Equal(DialogResult.OK, r)
         Assert.Equal({"ダイアログ郵便局 9990011", "ダイアログ東郵便局 9990012"}, listed.OrderBy(Function(x) x.Substring(x.Length - 7)))
@@ -291,16 +257,16 @@ Public Class DialogTests2
         OfficeRows()
         Dim dlg As New SubYubingyoForm("ダイアログ")
         Dim before, after, none As Integer
-        Dim r = D.Drive(Of SubYubingyoForm)(Function() dlg.ShowDialog(),
+        Dim r = Drive(Of SubYubingyoForm)(Function() dlg.ShowDialog(),
                                             Sub(f)
-                                                before = D.RowCount(f)
-                                                D.Ctl(Of TextBox)(f, "txtSearcode").Text = " "
-                                                D.Click(f, "btnSearch")
-                                                after = D.RowCount(f)
-                                                D.Ctl(Of TextBox)(f, "txtSearcode").Text = "該当なし郵便局"
-                                                D.Click(f, "btnSearch")
-                                                none = D.RowCount(f)
-                                                D.Click(f, "cmdCancel")
+                                                before = RowCount(f)
+                                                Ctl(Of TextBox)(f, "txtSearcode").Text = " "
+                                                Click(f, "btnSearch")
+                                                after = RowCount(f)
+                                                Ctl(Of TextBox)(f, "txtSearcode").Text = "該当なし郵便局"
+                                                Click(f, "btnSearch")
+                                                none = RowCount(f)
+                                                Click(f, "cmdCancel")
                                             End Sub)
         Assert.Equal(DialogResult.Cancel, r)
         Assert.Equal(3, before)

@@ -1,5 +1,4 @@
 Imports Xunit
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
@@ -12,16 +11,13 @@ Public Class FareTests
     Private Const Member As String = "FARE0001"
 
     Public Sub New()
-        TestDb.Init()
-        SystemContext.ComMemberID = Member
+        TestDb.InitMember(Member, TestDb.PcId)
         Clean()
     End Sub
 
     Private Shared Sub Clean()
-        For Each t As String In New String() {"T070DpcPlnTrxHer_1", "T070DpcPlnTrxHer_2", "T070DpcPlnTrxHer_3",
-                                              "T070MemberLinDic", "T070MemberFarDic", "T070MemberFarPdtDic", "T070PodStg"}
-            TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & Member & "'")
-        Next
+        TestDb.DeleteMemberRows(Member, "T070DpcPlnTrxHer_1", "T070DpcPlnTrxHer_2", "T070DpcPlnTrxHer_3",
+                                "T070MemberLinDic", "T070MemberFarDic", "T070MemberFarPdtDic", "T070PodStg")
         TestDb.Exec("DELETE FROM T070ConvrnPslClaCgoPdt WHERE label_print_shohin_cd = 'FT001'",
                     "DELETE FROM T030CmnDefpayCstmerMst WHERE EntCod = 'FTENT'",
                     "DELETE FROM T021Office WHERE CorCod = 'FTC'",

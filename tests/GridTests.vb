@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
@@ -15,24 +14,8 @@ Public Class GridTests
     End Sub
 
     Private Shared Function Place(ByVal ParamArray ctls As Control()) As Form
-        Dim f As New Form With {.Size = New Drawing.Size(600, 400)}
-        f.Controls.AddRange(ctls)
-        f.CreateControl()
-        For Each c As Control In ctls
-            c.CreateControl()
-        Next
-        Return f
+        Return PlaceOn(New Form With {.Size = New Drawing.Size(600, 400)}, ctls)
     End Function
-
-    Private Shared Sub CallProtected(ByVal target As Object, ByVal name As String, ByVal arg As Object)
-        Dim t As Type = target.GetType()
-        Dim m As MethodInfo = Nothing
-        While m Is Nothing
-            m = t.GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly, Nothing, New Type() {arg.GetType()}, Nothing)
-            t = t.BaseType
-        End While
-        m.Invoke(target, New Object() {arg})
-    End Sub
 
     ''' <summary>The DataGridView a grid shows its rows in (the grid itself, or the one inside a stand-in grid).</summary>
     Private Shared Function ViewOf(ByVal grid As Control) As DataGridView

@@ -12,17 +12,13 @@ Public Class LedgerTests
     Private Const U As String = "E2U"
 
     Public Sub New()
-        TestDb.Init()
-        SystemContext.ComMemberID = M
-        SystemContext.ComPcID = P
+        TestDb.InitMember(M, P)
         SystemContext.LoginUserID = U
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As String In {"T070MemberDic", "T070MemberLinDic", "T070MemberFarDic", "T070MemberFarPdtDic",
-                                 "T070MemberBchShpLnkageDic", "T070MemberHndlngPlcLnkageDic", "T070MemberTuisekiNoWaku", "T070TsuisekiNo"}
-            TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & M & "'")
-        Next
+        TestDb.DeleteMemberRows(M, "T070MemberDic", "T070MemberLinDic", "T070MemberFarDic", "T070MemberFarPdtDic",
+                                "T070MemberBchShpLnkageDic", "T070MemberHndlngPlcLnkageDic", "T070MemberTuisekiNoWaku", "T070TsuisekiNo")
         TestDb.Init()
     End Sub
 
@@ -55,7 +51,7 @@ Public Class LedgerTests
         Assert.Equal("F_NOW", T070MemberLinDic.GetMemberLinDic(M, P, U)("far_mot_cd"))
         Assert.Equal("current fare", T070MemberFarDic.GetRowData(M, P, U)("mot_far_nm"))
         Dim fares As DataTable = T070MemberFarPdtDic.GetLblPrtMemberPytMtdCod()
-        Assert.Equal({"current fare", "old fare"}, Col(fares, "mot_far_nm"))
+        Assert.Equal({"current fare", "old fare"}, TestDb.Column(fares, "mot_far_nm"))
         TestDb.Exec("DELETE FROM T070MemberLinDic WHERE com_member_id = 'E2LEDGER' AND apl_stt_ymd = 20110101")
         Assert.Null(T070MemberLinDic.GetMemberLinDic(M, P, U))
     End Sub
@@ -67,16 +63,16 @@ Public Class LedgerTests
                     "INSERT INTO T070MemberTuisekiNoWaku (com_member_id, com_pc_id, TsuisekiNoShikibetsuCD, KamotsuShohinCD, apl_stt_ymd, apl_tmt_ymd, tsuiseki_no_kosu) VALUES ('E2LEDGER', 'E2P', 'T1', 'K1', 20000101, 20101231, 5)",
                     "INSERT INTO T070MemberTuisekiNoWaku (com_member_id, com_pc_id, TsuisekiNoShikibetsuCD, KamotsuShohinCD, apl_stt_ymd, apl_tmt_ymd, tsuiseki_no_kosu) VALUES ('E2LEDGER', 'E2P', 'T1', 'K1', 20110101, NULL, 7)")
         Dim shops As DataTable = T070MemberBchShpLnkageDic.GetT070MemberBchShpLnkageDicData("C1", "S1")
-        Assert.Equal({"shop"}, Col(shops, "lin_shop_nm"))
+        Assert.Equal({"shop"}, TestDb.Column(shops, "lin_shop_nm"))
         ' A missing end date counts as 99991231.
         Dim waku As DataTable = T070MemberTuisekiNoWaku.SelectRecord("T1", "K1")
-        Assert.Equal({"7"}, Col(waku, "tsuiseki_no_kosu"))
+        Assert.Equal({"7"}, TestDb.Column(waku, "tsuiseki_no_kosu"))
         Assert.Equal(5L, CLng(T070MemberTuisekiNoWaku.SelectRecord(M, P, "T1", "K1", "20050101").Rows(0)("tsuiseki_no_kosu")))
         ' Today's allotment with the numbers left in its current range (100 - 91 + 1).
         TestDb.Exec("INSERT INTO T070TsuisekiNo VALUES ('E2LEDGER', 'E2P', 'T1', 'K1', '20240101', 1, 100, 91, '20000101', '99991231')",
                     "UPDATE T070MemberTuisekiNoWaku SET apl_tmt_ymd = 99991231 WHERE com_member_id = 'E2LEDGER' AND apl_stt_ymd = 20110101")
         Dim left As DataTable = T070MemberTuisekiNoWaku.GetTuisekiNoData()
-        Assert.Equal({"7"}, Col(left, "tsuiseki_no_kosu"))
+        Assert.Equal({"7"}, TestDb.Column(left, "tsuiseki_no_kosu"))
         Assert.Equal(10L, CLng(left.Rows(0)("ZAN_MAISU")))
     End Sub
 
@@ -86,18 +82,10 @@ Public Class LedgerTests
                     "INSERT INTO T070MemberHndlngPlcLnkageDic (com_member_id, com_pc_id, login_user_id, syu_com_member_id, syu_com_pc_id, syu_login_user_id, apl_stt_ymd, apl_tmt_ymd, syu_com_member_nm, syu_com_pc_nm, syu_login_user_nm, ScrLstDspOrdNum, del_kbn) VALUES ('E2LEDGER', 'E2P', 'E2U', 'SM1', 'SP1', 'SU1', 20110101, 99991231, 'm1', 'p1', 'u1', 1, '0')",
                     "INSERT INTO T070MemberHndlngPlcLnkageDic (com_member_id, com_pc_id, login_user_id, syu_com_member_id, syu_com_pc_id, syu_login_user_id, apl_stt_ymd, apl_tmt_ymd, syu_com_member_nm, syu_com_pc_nm, syu_login_user_nm, ScrLstDspOrdNum, del_kbn) VALUES ('E2LEDGER', 'E2P', 'E2U', 'SM3', 'SP3', 'SU3', 20000101, 20101231, 'm3', 'p3', 'u3', 0, '0')")
         Dim list As DataTable = T070MemberHndlngPlcLnkageDic.GetMemberUserList()
-        Assert.Equal({"SM1,SP1,SU1", "SM2,SP2,SU2"}, Col(list, "VALUE_MEMBER"))
+        Assert.Equal({"SM1,SP1,SU1", "SM2,SP2,SU2"}, TestDb.Column(list, "VALUE_MEMBER"))
         Assert.Equal("m1 p1 u1", list.Rows(0)("DISPLAY_MEMBER"))
         Assert.True(T070MemberHndlngPlcLnkageDic.CheckRecord())
         Assert.NotNull(T070MemberHndlngPlcLnkageDic.FindByPrimaryKey(M, P, U, "SM3", "SP3", "SU3", "20000101"))
     End Sub
-
-    Private Shared Function Col(ByVal dt As DataTable, ByVal column As String) As String()
-        Dim list As New List(Of String)
-        For Each r As DataRow In dt.Rows
-            list.Add(CStr(r(column)).Trim())
-        Next
-        Return list.ToArray()
-    End Function
 
 End Class

@@ -64,35 +64,6 @@ Public Class MainScreenTests
         Return CType(owner.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>A click as the mouse gives it (ButtonBase has no PerformClick).</summary>
-    Private Shared Sub Click(ByVal ctl As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>
-    ''' Runs action; a message box it shows (Mono's MessageBoxForm, its text in msgbox_text) is read and
-    ''' closed by a timer that ticks in the box's own message loop on this thread.
-    ''' </summary>
-    Friend Shared Function ShownMessage(ByVal action As Action) As String
-        Dim text As String = Nothing
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.GetType().Name = "MessageBoxForm" Then
-                                       text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                                       t.Stop()
-                                       f.Close()
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        action()
-        t.Stop()
-        t.Dispose()
-        Return text
-    End Function
-
     <Fact>
     Public Sub MainScreen_BuildsButtonsFromRows_ClickRunsRowMethod_LabelsShowLogin()
         Dim f = ShowMain()

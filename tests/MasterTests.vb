@@ -1,5 +1,4 @@
 Imports Xunit
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
 ''' <summary>J39 masters: register, search (TOP 50 keeps the first 50 in order), update, delete.</summary>
@@ -11,15 +10,11 @@ Public Class MasterTests
     Private Const P As String = "E2P"
 
     Public Sub New()
-        TestDb.Init()
-        SystemContext.ComMemberID = M
-        SystemContext.ComPcID = P
+        TestDb.InitMember(M, P)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As String In {"T070CliMst", "T070GrpDlivryPlcMst", "T070AtcMst", "T070PdtMst", "T070GrpPdtMst", "T070GrpLinMst", "T070UsrLinMst", "T070Numbering"}
-            TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & M & "'")
-        Next
+        TestDb.DeleteMemberRows(M, "T070CliMst", "T070GrpDlivryPlcMst", "T070AtcMst", "T070PdtMst", "T070GrpPdtMst", "T070GrpLinMst", "T070UsrLinMst", "T070Numbering")
         TestDb.Exec("DELETE FROM T040MTrcNoRangeSymCpy WHERE TrcNumIdentyCod = 'E2'",
                     "DELETE FROM T070ConvrnPslClaCgoPdt WHERE label_print_shohin_cd = 'E2'",
                     "DELETE FROM T030CmnSpayCstmerMst WHERE EntCod = 'E2'")
@@ -44,14 +39,6 @@ Public Class MasterTests
         Return dr
     End Function
 
-    Private Shared Function Names(ByVal dt As DataTable, ByVal column As String) As String()
-        Dim list As New List(Of String)
-        For Each r As DataRow In dt.Rows
-            list.Add(CStr(r(column)).Trim())
-        Next
-        Return list.ToArray()
-    End Function
-
     <Fact>
     Public Sub CliMst_RegisterSearchUpdateDelete()
         TestDb.Exec("INSERT INTO T070Numbering VALUES ('E2MASTER', 'E2P', '002', 41)")
@@ -61,10 +48,10 @@ Public Class MasterTests
         Assert.Equal("42", seq)
         Assert.Equal(1, ok)
         Dim found As DataTable = T070CliMst.GetKokyakuList("Yama", "", "", "", "", "1", "", "", "", "2", True)
-        Assert.Equal({"Yamada"}, Names(found, "kokyaku_nm"))
+        Assert.Equal({"Yamada"}, TestDb.Column(found, "kokyaku_nm"))
 
         T070CliMst.UpdateData(access, Customer("Suzuki", "K1"), "K1", count, ok, ng)
-        Assert.Equal({"Suzuki"}, Names(T070CliMst.GetKokyakuList("", "", "", "", "", "", "", "", "", "2", True), "kokyaku_nm"))
+        Assert.Equal({"Suzuki"}, TestDb.Column(T070CliMst.GetKokyakuList("", "", "", "", "", "", "", "", "", "2", True), "kokyaku_nm"))
 
         TestDb.Exec("UPDATE T070CliMst SET del_kbn = '1' WHERE com_member_id = 'E2MASTER'")
         Assert.Equal(0, T070CliMst.GetKokyakuList("", "", "", "", "", "", "", "", "", "2", True).Rows.Count)
@@ -86,8 +73,8 @@ Public Class MasterTests
         Finally
             access.Close()
         End Try
-        Assert.Equal({"1", "2"}, Names(TestDb.Query("SELECT sort_seq FROM T070GrpDlivryPlcMst WHERE com_member_id = 'E2MASTER' ORDER BY kokyaku_long_cd"), "sort_seq"))
-        Assert.Equal({"TG1"}, Names(T070GrpDlivryPlcMst.GetTodokeGroupList(), "code"))
+        Assert.Equal({"1", "2"}, TestDb.Column(TestDb.Query("SELECT sort_seq FROM T070GrpDlivryPlcMst WHERE com_member_id = 'E2MASTER' ORDER BY kokyaku_long_cd"), "sort_seq"))
+        Assert.Equal({"TG1"}, TestDb.Column(T070GrpDlivryPlcMst.GetTodokeGroupList(), "code"))
         Assert.Equal("group one", T070GrpDlivryPlcMst.GetTodokeGroupNm("TG1"))
     End Sub
 
@@ -110,7 +97,7 @@ Public Class MasterTests
                     "INSERT INTO T070PdtMst (com_member_id, com_pc_id, login_group_id, login_user_id, shohin_cd, shohin_nm, del_kbn) VALUES ('E2MASTER', 'E2P', ' ', 'U01', 'P3', 'gone', '1')",
                     "INSERT INTO T070PdtMst (com_member_id, com_pc_id, login_group_id, login_user_id, shohin_cd, shohin_nm, del_kbn) VALUES ('E2MASTER', 'E2P', ' ', 'U01', 'S1', 'set', '0')",
                     "INSERT INTO T070GrpPdtMst VALUES ('E2MASTER', 'E2P', ' ', 'U01', 'S1', 'P1', 1, '0')")
-        Assert.Equal({"P1", "P2"}, Names(New T070PdtMst().GetShohinList("", "", "", "", True), "shohin_cd"))
+        Assert.Equal({"P1", "P2"}, TestDb.Column(New T070PdtMst().GetShohinList("", "", "", "", True), "shohin_cd"))
         Assert.Equal("one", T070PdtMst.FindByPrimaryKey("P1")("shohin_nm"))
     End Sub
 
@@ -132,7 +119,7 @@ Public Class MasterTests
                     "INSERT INTO T070ConvrnPslClaCgoPdt (yubin_sbt, label_print_shohin_cd, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('8', 'E2', '20000101', '99991231')",
                     "INSERT INTO T070ConvrnPslClaCgoPdt (yubin_sbt, label_print_shohin_cd, RcdAplSttYmd, RcdAplTmtYmd) VALUES ('9', 'E2', '20000101', '20101231')",
                     "INSERT INTO T030CmnSpayCstmerMst VALUES ('E2', 'B1', '0', '20000101', '99991231')")
-        Assert.Equal({"N1"}, Names(T040MTrcNoRangeSymCpy.FindByPrimaryKey("1500"), "NumPdtCod"))
+        Assert.Equal({"N1"}, TestDb.Column(T040MTrcNoRangeSymCpy.FindByPrimaryKey("1500"), "NumPdtCod"))
         ' Same range but another length: not this range.
         Assert.Equal(0, T040MTrcNoRangeSymCpy.FindByPrimaryKey("15000").Rows.Count)
         Assert.Equal(0, T040MTrcNoRangeSymCpy.FindByPrimaryKey("2500").Rows.Count)

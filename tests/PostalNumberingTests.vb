@@ -1,6 +1,5 @@
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
 ''' <summary>J42 postal masters and J43 numbering.</summary>
@@ -11,15 +10,11 @@ Public Class PostalNumberingTests
     Private Const P As String = "E2P"
 
     Public Sub New()
-        TestDb.Init()
-        SystemContext.ComMemberID = M
-        SystemContext.ComPcID = P
+        TestDb.InitMember(M, P)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As String In {"T070Numbering", "T070AdmShoriNo", "T070TsuisekiNo"}
-            TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & M & "'")
-        Next
+        TestDb.DeleteMemberRows(M, "T070Numbering", "T070AdmShoriNo", "T070TsuisekiNo")
         TestDb.Exec("DELETE FROM T021SortNo WHERE PslNum LIKE '999%'", "DELETE FROM T021Office WHERE CorCod = 'E2'",
                     "DELETE FROM T021PostalZone WHERE MilDctNum LIKE '999%'", "DELETE FROM T050YpkSiz WHERE YpkSizRngCod = 'E2'",
                     "DELETE FROM T070CodMst WHERE syscode1 = '商品サイズ区分' AND code_no LIKE 'E2%'",
@@ -68,7 +63,7 @@ Public Class PostalNumberingTests
         TestDb.Exec("INSERT INTO T070AdmShoriNo VALUES ('E2NUMBER', 'E2P', 'G01', 'U01', '1', 2, '20240102')",
                     "INSERT INTO T070AdmShoriNo VALUES ('E2NUMBER', 'E2P', 'G01', 'U01', '1', 1, '20240101')",
                     "INSERT INTO T070TsuisekiNo (com_member_id, com_pc_id, TsuisekiNoShikibetsuCD, KamotsuShohinCD, get_ymd, tsuiseki_no_now) VALUES ('E2NUMBER', 'E2P', 'T1', 'K1', '20240101', 10)")
-        Assert.Equal({"1", "2"}, TestDbRows(T070AdmShoriNo.GetShoriBiData("1"), "shori_no"))
+        Assert.Equal({"1", "2"}, TestDb.Column(T070AdmShoriNo.GetShoriBiData("1"), "shori_no"))
         Dim data As New Dictionary(Of String, Object) From {{"tsuiseki_no_now", 11}}
         Assert.True(T070TsuisekiNo.UpdatePrimaryKey("T1", "K1", "20240101", data))
         Assert.False(T070TsuisekiNo.UpdatePrimaryKey("T1", "K1", "20240102", data))
@@ -87,11 +82,11 @@ Public Class PostalNumberingTests
                     "INSERT INTO T050YpkSiz VALUES ('E2', 'E2B', '0', '20000101', '99991231')",
                     "INSERT INTO T050YpkSiz VALUES ('E2', 'E2A', '0', '20000101', '20101231')")
         Dim sort As DataTable = T021SortNo.FindByPrimaryKey("999-0001")
-        Assert.Equal({"T"}, TestDbRows(sort, "SrtNumTmnNum"))
+        Assert.Equal({"T"}, TestDb.Column(sort, "SrtNumTmnNum"))
         Assert.Equal("1310100101", sort.Rows(0)("JISCD"))
         ' The 7-digit row has expired, so the 5-digit one answers.
-        Assert.Equal({"O5"}, TestDbRows(Entity.T021PostalZone.GetChrgCod("9990001"), "InChrgOBsCod"))
-        Assert.Equal({"E2B"}, TestDbRows(T050YpkSiz.FindByPrimaryKey("E2"), "VALUE"))
+        Assert.Equal({"O5"}, TestDb.Column(Entity.T021PostalZone.GetChrgCod("9990001"), "InChrgOBsCod"))
+        Assert.Equal({"E2B"}, TestDb.Column(T050YpkSiz.FindByPrimaryKey("E2"), "VALUE"))
     End Sub
 
     ' Both day classes give the number of days: the normal class's NrmDelvryDayNum (once the class
@@ -110,13 +105,5 @@ Public Class PostalNumberingTests
         Assert.True(T021DeliveryDays.GetDeliveryDays("999-0100", "999-0200", "", "01", "", "", "", "", "0", "0", "0", "0", "0", "0", days, slot, note, err))
         Assert.Equal(4, days)
     End Sub
-
-    Private Shared Function TestDbRows(ByVal dt As DataTable, ByVal column As String) As String()
-        Dim list As New List(Of String)
-        For Each r As DataRow In dt.Rows
-            list.Add(CStr(r(column)).Trim())
-        Next
-        Return list.ToArray()
-    End Function
 
 End Class

@@ -1,5 +1,4 @@
 Imports Xunit
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
 ''' <summary>J41 settings tables.</summary>
@@ -10,16 +9,12 @@ Public Class SettingsTableTests
     Private Const P As String = "E2P"
 
     Public Sub New()
-        TestDb.Init()
-        SystemContext.ComMemberID = M
-        SystemContext.ComPcID = P
+        TestDb.InitMember(M, P)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As String In {"T070SysControl", "T070MstBkupRestore", "T070PodStg", "T070VerInf", "T070MstCndCaptur",
-                                 "T070MstStgInpOupHer", "T070SepDefLdgShtMstHer", "T070MenuSetting"}
-            TestDb.Exec("DELETE FROM " & t & " WHERE com_member_id = '" & M & "'")
-        Next
+        TestDb.DeleteMemberRows(M, "T070SysControl", "T070MstBkupRestore", "T070PodStg", "T070VerInf", "T070MstCndCaptur",
+                                "T070MstStgInpOupHer", "T070SepDefLdgShtMstHer", "T070MenuSetting")
         TestDb.Exec("DELETE FROM T070FormSetting WHERE form_id = 'E2FORM'",
                     "DELETE FROM T070DispColumnChange WHERE pgid = 'E2PG'",
                     "DELETE FROM T070WrkToggleState WHERE pgId = 'E2PG'",
@@ -27,14 +22,6 @@ Public Class SettingsTableTests
                     "DELETE FROM T070TaxStg WHERE RcdAplSttYmd IN ('19000101', '19000102')")
         TestDb.Init()
     End Sub
-
-    Private Shared Function Col(ByVal dt As DataTable, ByVal column As String) As String()
-        Dim list As New List(Of String)
-        For Each r As DataRow In dt.Rows
-            list.Add(CStr(r(column)).Trim())
-        Next
-        Return list.ToArray()
-    End Function
 
     <Fact>
     Public Sub FormSetting_And_MenuSetting_ButtonsInPanelOrder()
@@ -44,8 +31,8 @@ Public Class SettingsTableTests
                     "INSERT INTO T070MenuSetting VALUES ('E2SETTNG', 'E2P', '1', '1', 'm2', 'MENU', 1, 'P', 2)",
                     "INSERT INTO T070MenuSetting VALUES ('E2SETTNG', 'E2P', '1', '1', 'm1', 'MENU', 1, 'P', 1)",
                     "INSERT INTO T070MenuSetting VALUES ('E2SETTNG', 'E2P', '1', '1', 'x', 'OTHER', 1, 'P', 0)")
-        Assert.Equal({"a", "b", "c"}, Col(T070FormSetting.GetMenuButtonData("E2FORM"), "button_nm"))
-        Assert.Equal({"m1", "m2"}, Col(T070MenuSetting.GetMenuButtonData("1", "MENU"), "button_nm"))
+        Assert.Equal({"a", "b", "c"}, TestDb.Column(T070FormSetting.GetMenuButtonData("E2FORM"), "button_nm"))
+        Assert.Equal({"m1", "m2"}, TestDb.Column(T070MenuSetting.GetMenuButtonData("1", "MENU"), "button_nm"))
     End Sub
 
     <Fact>
@@ -58,7 +45,7 @@ Public Class SettingsTableTests
         Finally
             access.Close()
         End Try
-        Assert.Equal({"first", "second"}, Col(T070DispColumnChange.GetColumns("E2PG", "G"), "columnnm"))
+        Assert.Equal({"first", "second"}, TestDb.Column(T070DispColumnChange.GetColumns("E2PG", "G"), "columnnm"))
 
         T070WrkToggleState.SaveToggleState("E2PG", "btn", True)
         Assert.True(T070WrkToggleState.GetToggleState("E2PG", "btn"))
@@ -87,7 +74,7 @@ Public Class SettingsTableTests
             access.Close()
         End Try
         Dim checkedAt As String = CStr(TestDb.Query("SELECT before_check_date FROM T070VerInf WHERE com_member_id = 'E2SETTNG'").Rows(0)(0))
-        Assert.Equal(DateTime.Now.ToString("yyyyMMdd"), checkedAt.Substring(0, 8))
+        Assert.Equal(TestDb.Today8(), checkedAt.Substring(0, 8))
     End Sub
 
     <Fact>
@@ -128,7 +115,7 @@ Public Class SettingsTableTests
             access.Close()
         End Try
         Dim rows As DataTable = T070MstCndCaptur.GetMstCndCapturData("F1")
-        Assert.Equal({"9", "10"}, Col(rows, "seq_no"))
+        Assert.Equal({"9", "10"}, TestDb.Column(rows, "seq_no"))
         Assert.True(IsDBNull(rows.Rows(0)("cnt_limit")))
         ' display_seq is a number: 10 is the largest, not "9".
         Assert.Equal(CInt(TestDb.Query("SELECT MAX(display_seq) FROM T070MstStgInpOupHer").Rows(0)(0)), T070MstStgInpOupHer.GetMaxDisplaySeq())

@@ -22,7 +22,7 @@ Public Class StartupTests
         Dim result As Boolean = True
         Dim msg As String
         Try
-            msg = MainScreenTests.ShownMessage(Sub() result = SystemContext.Initialize())
+            msg = ShownMessage(Sub() result = SystemContext.Initialize())
         Finally
             IO.File.Move(file & ".away", file)
         End Try
@@ -43,7 +43,7 @@ Public Class StartupTests
         Dim result As Boolean = True
         Dim msg As String
         Try
-            msg = MainScreenTests.ShownMessage(Sub() result = SystemContext.Initialize())
+            msg = ShownMessage(Sub() result = SystemContext.Initialize())
         Finally
             IO.File.WriteAllText(file, shipped)
         End Try

@@ -45,6 +45,34 @@ Public Module TestDb
         SystemContext.LoginUserID = UserId
     End Sub
 
+    ''' <summary>Init, then the login context of a member and PC of one test class alone.</summary>
+    Public Sub InitMember(ByVal memberId As String, ByVal pcId As String)
+        Init()
+        SystemContext.ComMemberID = memberId
+        SystemContext.ComPcID = pcId
+    End Sub
+
+    ''' <summary>Deletes the member's rows from each table (a test class's clean-up).</summary>
+    Public Sub DeleteMemberRows(ByVal memberId As String, ByVal ParamArray tables As String())
+        For Each t As String In tables
+            Exec("DELETE FROM " & t & " WHERE com_member_id = '" & memberId & "'")
+        Next
+    End Sub
+
+    ''' <summary>Today as yyyyMMdd, or the day addDays away.</summary>
+    Public Function Today8(Optional ByVal addDays As Integer = 0) As String
+        Return DateTime.Now.AddDays(addDays).ToString("yyyyMMdd")
+    End Function
+
+    ''' <summary>The column's values of every row as trimmed text.</summary>
+    Public Function Column(ByVal dt As DataTable, ByVal name As String) As String()
+        Dim list As New List(Of String)
+        For Each r As DataRow In dt.Rows
+            list.Add(CStr(r(name)).Trim())
+        Next
+        Return list.ToArray()
+    End Function
+
     ''' <summary>Runs statements on the test database (test data set-up).</summary>
     Public Sub Exec(ByVal ParamArray statements As String())
         For Each sql As String In statements

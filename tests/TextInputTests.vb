@@ -12,22 +12,24 @@ Public Class TextInputTests
         TestDb.Init()
     End Sub
 
-    ' A typed key as the form's message loop delivers it: True when the control takes it.
+    ' A typed key as the form's message loop delivers it to the control's OnKeyPress: True when the control takes it.
+    Private Shared Function Takes(ByVal onKeyPress As Action(Of KeyPressEventArgs), ByVal c As Char) As Boolean
+        Dim e As New KeyPressEventArgs(c)
+        onKeyPress(e)
+        Return Not e.Handled
+    End Function
+
     Private Class NumberBox
         Inherits EditNumber
         Public Function Takes(ByVal c As Char) As Boolean
-            Dim e As New KeyPressEventArgs(c)
-            OnKeyPress(e)
-            Return Not e.Handled
+            Return TextInputTests.Takes(AddressOf OnKeyPress, c)
         End Function
     End Class
 
     Private Class TextBoxUnderTest
         Inherits EditText
         Public Function Takes(ByVal c As Char) As Boolean
-            Dim e As New KeyPressEventArgs(c)
-            OnKeyPress(e)
-            Return Not e.Handled
+            Return TextInputTests.Takes(AddressOf OnKeyPress, c)
         End Function
     End Class
 

@@ -14,10 +14,6 @@ Public Class UtilityTests
         TestDb.Init()
     End Sub
 
-    Private Shared Function Today8() As String
-        Return DateTime.Now.ToString("yyyyMMdd")
-    End Function
-
     ' ---- Core ----
 
     <Fact>
@@ -199,8 +195,8 @@ Public Class UtilityTests
 
     <Fact>
     Public Sub SqlHelper_ServerDates()
-        Assert.Equal(Today8(), SqlHelper.ConvertSqlDataToLng())
-        Assert.Equal(DateTime.Now.AddDays(-1).ToString("yyyyMMdd"), SqlHelper.ConvertSqlPreDataToLng())
+        Assert.Equal(TestDb.Today8(), SqlHelper.ConvertSqlDataToLng())
+        Assert.Equal(TestDb.Today8(-1), SqlHelper.ConvertSqlPreDataToLng())
         Assert.Equal(DateTime.Today, SqlHelper.GetNowDate())
         Assert.InRange(SqlHelper.GetNowDateTime(), DateTime.Now.AddMinutes(-1), DateTime.Now.AddMinutes(1))
     End Sub
@@ -217,7 +213,7 @@ Public Class UtilityTests
         Assert.Equal("x", row("nv"))
         Assert.Equal(1L, row("inside"))
         Assert.Equal(0L, row("outside"))
-        Assert.Equal(Today8(), row("today"))
+        Assert.Equal(TestDb.Today8(), row("today"))
         ' The simple CASE of SqlSelect compares the column with the condition value.
         Assert.Equal("flg = (CASE flg WHEN N'1' THEN N'A' ELSE N'B' END)", SqlHelper.SqlSelect("flg", "N'1'", "N'A'", "N'B'"))
     End Sub

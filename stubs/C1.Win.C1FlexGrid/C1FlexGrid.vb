@@ -1,5 +1,6 @@
 ' Stand-in for ComponentOne FlexGrid (C1.Win.C1FlexGrid: C1FlexGridBase, C1FlexGrid), built on a WinForms
-' DataGridView that fills the control. Only the members the project calls.
+' DataGridView that fills the control. Only the members the project calls. The view and cell plumbing it
+' shares with the True DBGrid stand-in is in stubs/Common/GridHost.vb.
 '
 ' Indices are FlexGrid's: row 0 is the fixed header row (the DataGridView column headers) and column 0 the
 ' fixed row-header column, so data rows are 1 .. Rows.Count - 1 and data columns 1 .. Cols.Count - 1.
@@ -29,11 +30,12 @@ Imports System.ComponentModel
 Imports System.Data
 Imports System.Drawing
 Imports System.Windows.Forms
+Imports Stubs.Common
 
 Namespace C1.Win.C1FlexGrid
 
     Public Class C1FlexGridBase
-        Inherits Control
+        Inherits GridHost
         Implements ISupportInitialize
 
         Private _view As FlexGridView
@@ -72,15 +74,9 @@ Namespace C1.Win.C1FlexGrid
             AddHandler _view.CellEndEdit, AddressOf View_CellEndEdit
             AddHandler _view.ColumnHeaderMouseClick, AddressOf View_ColumnHeaderMouseClick
             AddHandler _view.EditingControlShowing, AddressOf View_EditingControlShowing
-            Controls.Add(_view)
+            ShowView(_view)
             ApplyStyles()
         End Sub
-
-        Friend ReadOnly Property View() As DataGridView
-            Get
-                Return _view
-            End Get
-        End Property
 
 #Region "Collections and properties"
 
@@ -109,10 +105,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As Object)
                 _dataSource = value
-                Dim dv As DataView = TryCast(value, DataView)
-                If TypeOf value Is DataTable Then
-                    dv = DirectCast(value, DataTable).DefaultView
-                End If
+                Dim dv As DataView = AsDataView(value)
                 _binding = True
                 Try
                     If _view.DataSource Is Nothing Then
@@ -303,11 +296,7 @@ Namespace C1.Win.C1FlexGrid
                 If c.ViewColumn Is Nothing Then
                     Return vr.HeaderCell.Value
                 End If
-                Dim drv As DataRowView = TryCast(vr.DataBoundItem, DataRowView)
-                If drv IsNot Nothing AndAlso c.ViewColumn.DataPropertyName <> "" Then
-                    Return drv(c.ViewColumn.DataPropertyName)
-                End If
-                Return vr.Cells(c.ViewColumn.Index).Value
+                Return ReadCell(vr, c.ViewColumn)
             End Get
             Set(ByVal value As Object)
                 Dim c As Column = _cols(col)
@@ -320,12 +309,7 @@ Namespace C1.Win.C1FlexGrid
                     vr.HeaderCell.Value = value
                     Return
                 End If
-                Dim drv As DataRowView = TryCast(vr.DataBoundItem, DataRowView)
-                If drv IsNot Nothing AndAlso c.ViewColumn.DataPropertyName <> "" Then
-                    drv.Row(c.ViewColumn.DataPropertyName) = If(value, DBNull.Value)
-                Else
-                    vr.Cells(c.ViewColumn.Index).Value = value
-                End If
+                WriteCell(vr, c.ViewColumn, value)
             End Set
         End Property
 
@@ -549,7 +533,7 @@ Namespace C1.Win.C1FlexGrid
             Return Not e.Cancel
         End Function
 
-        Friend Sub ViewCurrentCellChanged()
+        Friend Overrides Sub ViewCurrentCellChanged()
             If Not _inSelect Then
                 _rowSel = Row
                 _colSel = Col
@@ -563,20 +547,14 @@ Namespace C1.Win.C1FlexGrid
             End If
         End Sub
 
-        Friend Sub ViewKeyDown(ByVal e As KeyEventArgs)
-            OnKeyDown(e)
-        End Sub
-
         Friend Sub ViewKeyDownEdit(ByVal e As KeyEditEventArgs)
             RaiseEvent KeyDownEdit(Me, e)
         End Sub
 
-        Friend Sub ViewMouseDown(ByVal e As MouseEventArgs)
-            OnMouseDown(e)
-        End Sub
-
-        Friend Sub ViewMouseUp(ByVal e As MouseEventArgs)
-            OnMouseUp(e)
+        ''' <summary>A click makes good a cancelled move (see FlexGridView) before the grid hears of it.</summary>
+        Friend Overrides Sub ViewMouseDown(ByVal e As MouseEventArgs)
+            _view.RestoreCancelledMove()
+            MyBase.ViewMouseDown(e)
         End Sub
 
         Friend Sub ViewMouseClick(ByVal e As MouseEventArgs)
@@ -585,14 +563,6 @@ Namespace C1.Win.C1FlexGrid
 
         Friend Sub ViewMouseDoubleClick(ByVal e As MouseEventArgs)
             OnMouseDoubleClick(e)
-        End Sub
-
-        Friend Sub ViewClick(ByVal e As EventArgs)
-            OnClick(e)
-        End Sub
-
-        Friend Sub ViewDoubleClick(ByVal e As EventArgs)
-            OnDoubleClick(e)
         End Sub
 
         Friend ReadOnly Property PaintEnabled() As Boolean
@@ -732,11 +702,6 @@ Namespace C1.Win.C1FlexGrid
 
 #Region "Control"
 
-        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-            MyBase.OnGotFocus(e)
-            _view.Focus()
-        End Sub
-
         ''' <summary>Controls hosted over cells are kept in front of the DataGridView.</summary>
         Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
             MyBase.OnControlAdded(e)
@@ -755,22 +720,17 @@ Namespace C1.Win.C1FlexGrid
 
     ''' <summary>The DataGridView inside the grid: hands moves, keys, mouse and painting to its owner.</summary>
     Friend Class FlexGridView
-        Inherits DataGridView
+        Inherits HostedGridView
 
         Private _owner As C1FlexGridBase
         Private _cancelledMove As Boolean
 
         Friend Sub New(ByVal owner As C1FlexGridBase)
-            Dock = DockStyle.Fill
-            AllowUserToAddRows = False
-            AllowUserToDeleteRows = False
-            AutoGenerateColumns = False
             RowHeadersWidth = 20
             SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
-            ' Binding works before the grid is placed on a form.
-            BindingContext = New BindingContext()
             ' Set last: the owner hears of nothing while the view is being made.
             _owner = owner
+            Attach(owner)
         End Sub
 
         Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, _
@@ -782,13 +742,6 @@ Namespace C1.Win.C1FlexGrid
             End If
             Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         End Function
-
-        Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
-            MyBase.OnCurrentCellChanged(e)
-            If _owner IsNot Nothing Then
-                _owner.ViewCurrentCellChanged()
-            End If
-        End Sub
 
         Protected Overrides Sub OnSelectionChanged(ByVal e As EventArgs)
             MyBase.OnSelectionChanged(e)
@@ -816,10 +769,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-            _owner.ViewKeyDown(e)
-            If Not e.Handled Then
-                MyBase.OnKeyDown(e)
-            End If
+            MyBase.OnKeyDown(e)
             RestoreCancelledMove()
         End Sub
 
@@ -838,17 +788,6 @@ Namespace C1.Win.C1FlexGrid
             Return done
         End Function
 
-        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
-            MyBase.OnMouseDown(e)
-            RestoreCancelledMove()
-            _owner.ViewMouseDown(e)
-        End Sub
-
-        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-            MyBase.OnMouseUp(e)
-            _owner.ViewMouseUp(e)
-        End Sub
-
         Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseClick(e)
             _owner.ViewMouseClick(e)
@@ -857,16 +796,6 @@ Namespace C1.Win.C1FlexGrid
         Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseDoubleClick(e)
             _owner.ViewMouseDoubleClick(e)
-        End Sub
-
-        Protected Overrides Sub OnClick(ByVal e As EventArgs)
-            MyBase.OnClick(e)
-            _owner.ViewClick(e)
-        End Sub
-
-        Protected Overrides Sub OnDoubleClick(ByVal e As EventArgs)
-            MyBase.OnDoubleClick(e)
-            _owner.ViewDoubleClick(e)
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)

@@ -41,10 +41,7 @@ Namespace C1.Win.C1FlexGrid
                 Return _grid.View.RowTemplate.Height
             End Get
             Set(ByVal value As Integer)
-                _grid.View.RowTemplate.Height = value
-                For Each r As DataGridViewRow In _grid.View.Rows
-                    r.Height = value
-                Next
+                _grid.View.SetRowHeight(value)
             End Set
         End Property
 

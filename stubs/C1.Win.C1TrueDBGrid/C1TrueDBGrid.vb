@@ -1,6 +1,7 @@
 ' Stand-in for ComponentOne True DBGrid (C1.Win.C1TrueDBGrid: C1TrueDBGrid, C1DataColumn, ValueItems,
 ' Split, SelectedRowCollection, RowColChangeEventArgs, PresentationEnum), built on a WinForms DataGridView
-' that fills the control. Only the members the project calls.
+' that fills the control. Only the members the project calls. The view and cell plumbing it shares with the
+' FlexGrid stand-in is in stubs/Common/GridHost.vb.
 '
 ' Rows and columns count from 0 (no fixed row or column). Binding a DataTable or DataView makes one column
 ' per data column. A column whose ValueItems.Presentation is CheckBox shows a check box, ticked when the
@@ -11,6 +12,7 @@ Imports System.Collections.Generic
 Imports System.Data
 Imports System.Drawing
 Imports System.Windows.Forms
+Imports Stubs.Common
 
 Namespace C1.Win.C1TrueDBGrid
 
@@ -233,7 +235,7 @@ Namespace C1.Win.C1TrueDBGrid
     End Class
 
     Public Class C1TrueDBGrid
-        Inherits Control
+        Inherits GridHost
 
         Private _view As TrueDBGridView
         Private _columns As New C1DataColumnCollection()
@@ -247,14 +249,8 @@ Namespace C1.Win.C1TrueDBGrid
             _splits = New SplitCollection(Me)
             _selectedRows = New SelectedRowCollection(Me)
             AddHandler _view.CellPainting, AddressOf View_CellPainting
-            Controls.Add(_view)
+            ShowView(_view)
         End Sub
-
-        Friend ReadOnly Property View() As DataGridView
-            Get
-                Return _view
-            End Get
-        End Property
 
         ''' <summary>A DataTable or DataView to show, or Nothing to unbind; the columns are made anew.</summary>
         Public Property DataSource() As Object
@@ -269,10 +265,7 @@ Namespace C1.Win.C1TrueDBGrid
 
         ''' <summary>Reads the data source again; holdFields keeps the columns (made anew if there are none).</summary>
         Public Sub Rebind(ByVal holdFields As Boolean)
-            Dim dv As DataView = TryCast(_dataSource, DataView)
-            If TypeOf _dataSource Is DataTable Then
-                dv = DirectCast(_dataSource, DataTable).DefaultView
-            End If
+            Dim dv As DataView = AsDataView(_dataSource)
             _binding = True
             Try
                 _view.DataSource = Nothing
@@ -327,23 +320,11 @@ Namespace C1.Win.C1TrueDBGrid
         ''' <summary>Stored cell value; writes go to the bound DataRow.</summary>
         Default Public Property Item(ByVal row As Integer, ByVal col As Integer) As Object
             Get
-                Dim vr As DataGridViewRow = _view.Rows(row)
-                Dim vc As DataGridViewColumn = _columns(col).ViewColumn
-                Dim drv As DataRowView = TryCast(vr.DataBoundItem, DataRowView)
-                If drv IsNot Nothing AndAlso vc.DataPropertyName <> "" Then
-                    Return drv(vc.DataPropertyName)
-                End If
-                Return vr.Cells(vc.Index).Value
+                Return ReadCell(_view.Rows(row), _columns(col).ViewColumn)
             End Get
             Set(ByVal value As Object)
-                Dim vr As DataGridViewRow = _view.Rows(row)
                 Dim vc As DataGridViewColumn = _columns(col).ViewColumn
-                Dim drv As DataRowView = TryCast(vr.DataBoundItem, DataRowView)
-                If drv IsNot Nothing AndAlso vc.DataPropertyName <> "" Then
-                    drv.Row(vc.DataPropertyName) = If(value, DBNull.Value)
-                Else
-                    vr.Cells(vc.Index).Value = value
-                End If
+                WriteCell(_view.Rows(row), vc, value)
                 _view.InvalidateCell(vc.Index, row)
             End Set
         End Property
@@ -364,10 +345,7 @@ Namespace C1.Win.C1TrueDBGrid
                 Return _view.RowTemplate.Height - 1
             End Get
             Set(ByVal value As Integer)
-                _view.RowTemplate.Height = value + 1
-                For Each r As DataGridViewRow In _view.Rows
-                    r.Height = value + 1
-                Next
+                _view.SetRowHeight(value + 1)
             End Set
         End Property
 
@@ -375,30 +353,10 @@ Namespace C1.Win.C1TrueDBGrid
         Protected Overridable Sub OnRowColChange(ByVal e As RowColChangeEventArgs)
         End Sub
 
-        Friend Sub ViewCurrentCellChanged()
+        Friend Overrides Sub ViewCurrentCellChanged()
             If Not _binding Then
                 OnRowColChange(New RowColChangeEventArgs())
             End If
-        End Sub
-
-        Friend Sub ViewKeyDown(ByVal e As KeyEventArgs)
-            OnKeyDown(e)
-        End Sub
-
-        Friend Sub ViewMouseDown(ByVal e As MouseEventArgs)
-            OnMouseDown(e)
-        End Sub
-
-        Friend Sub ViewMouseUp(ByVal e As MouseEventArgs)
-            OnMouseUp(e)
-        End Sub
-
-        Friend Sub ViewClick(ByVal e As EventArgs)
-            OnClick(e)
-        End Sub
-
-        Friend Sub ViewDoubleClick(ByVal e As EventArgs)
-            OnDoubleClick(e)
         End Sub
 
         Private Sub View_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
@@ -417,65 +375,18 @@ Namespace C1.Win.C1TrueDBGrid
             e.Handled = True
         End Sub
 
-        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-            MyBase.OnGotFocus(e)
-            _view.Focus()
-        End Sub
-
     End Class
 
-    ''' <summary>The DataGridView inside the grid: hands row changes, keys and mouse to its owner.</summary>
+    ''' <summary>The DataGridView inside the grid, without row headers.</summary>
     Friend Class TrueDBGridView
-        Inherits DataGridView
-
-        Private _owner As C1TrueDBGrid
+        Inherits HostedGridView
 
         Friend Sub New(ByVal owner As C1TrueDBGrid)
-            Dock = DockStyle.Fill
             BorderStyle = BorderStyle.None
-            AllowUserToAddRows = False
-            AllowUserToDeleteRows = False
-            AutoGenerateColumns = False
             RowHeadersVisible = False
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
-            ' Binding works before the grid is placed on a form.
-            BindingContext = New BindingContext()
             ' Set last: the owner hears of nothing while the view is being made.
-            _owner = owner
-        End Sub
-
-        Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
-            MyBase.OnCurrentCellChanged(e)
-            If _owner IsNot Nothing Then
-                _owner.ViewCurrentCellChanged()
-            End If
-        End Sub
-
-        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-            _owner.ViewKeyDown(e)
-            If Not e.Handled Then
-                MyBase.OnKeyDown(e)
-            End If
-        End Sub
-
-        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
-            MyBase.OnMouseDown(e)
-            _owner.ViewMouseDown(e)
-        End Sub
-
-        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-            MyBase.OnMouseUp(e)
-            _owner.ViewMouseUp(e)
-        End Sub
-
-        Protected Overrides Sub OnClick(ByVal e As EventArgs)
-            MyBase.OnClick(e)
-            _owner.ViewClick(e)
-        End Sub
-
-        Protected Overrides Sub OnDoubleClick(ByVal e As EventArgs)
-            MyBase.OnDoubleClick(e)
-            _owner.ViewDoubleClick(e)
+            Attach(owner)
         End Sub
 
     End Class

@@ -1,6 +1,7 @@
 ' Stand-in for PAKSUMlib (the Yu-Pack parcel rate engine, class PAKSUM.cPAKSUM, called by
 ' Utility.UnchinCalculator.CalculateYuPackUnchin). It prices a shipment with the rate table
-' PAKSUMlib/paksum.txt next to the stubs assembly (format and codes in its header).
+' PAKSUMlib/paksum.txt next to the stubs assembly (format and codes in its header; read by
+' stubs/Common/DataFile.vb, RateTable, shared with ZIPSUMlib).
 ' INIT loads the table, FIN drops it. Sum returns 0 and the amounts, or, with every amount 0:
 '   1 sending date missing, not yyyyMMdd, or before the table; 2 unknown size_kbn;
 '   3 origin or destination not placeable (empty sashidashi_ken_jis / todoke_jis_cd, or a prefecture
@@ -19,24 +20,18 @@
 ' EntCod, BEsCod, Dep001Cod, Dep002Cod, sashidashi_shiku_jis, kamotsushohin_cd, tudodai_sbt,
 ' kukoriyo_kbn, leisure_kbn and honnin_sbt do not change the price.
 Imports System.Collections.Generic
-Imports System.IO
+Imports Stubs.Common
 
 Namespace PAKSUMlib.PAKSUM
 
     Public Class cPAKSUM
 
-        ' Rate rows: section, from_ymd, key, limit, amount[, note]
-        Private m_Rates As List(Of String()) = Nothing
+        Private m_Rates As RateTable = Nothing
 
         Public Function INIT() As Integer
-            Dim path As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(cPAKSUM).Assembly.Location), "PAKSUMlib", "paksum.txt")
-            If Not File.Exists(path) Then Return 9
-            m_Rates = New List(Of String())
-            For Each line As String In File.ReadAllLines(path, System.Text.Encoding.UTF8)
-                If line.Trim() = String.Empty OrElse line.StartsWith("#") Then Continue For
-                Dim f() As String = line.Split(ControlChars.Tab)
-                If f.Length >= 5 Then m_Rates.Add(f)
-            Next
+            Dim rates As RateTable = RateTable.Load("PAKSUMlib", "paksum.txt")
+            If rates Is Nothing Then Return 9
+            m_Rates = rates
             Return 0
         End Function
 
@@ -69,22 +64,20 @@ Namespace PAKSUMlib.PAKSUM
 
             ' Sending date
             Dim ymd As String = Text(hassou_ymd)
-            Dim d As DateTime
-            If Not DateTime.TryParseExact(ymd, "yyyyMMdd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then Return 1
-            If Rows("KIHON", ymd).Count = 0 Then Return 1
+            If Not m_Rates.Covers(ymd) Then Return 1
 
             ' Size, then the zone between the two prefectures
             Dim size As String = Text(size_kbn)
-            If Rows("KIHON", ymd).FindAll(Function(r) r(2) = size).Count = 0 Then Return 2
+            If m_Rates.Rows("KIHON", ymd).FindAll(Function(r) r(2) = size).Count = 0 Then Return 2
             Dim fromPref As String = Text(sashidashi_ken_jis)
             Dim toJis As String = Text(todoke_jis_cd)
             If fromPref.Length < 2 OrElse toJis.Length < 2 Then Return 3
             fromPref = fromPref.Substring(0, 2)
             Dim toPref As String = toJis.Substring(0, 2)
             Dim pair As String = If(String.CompareOrdinal(fromPref, toPref) <= 0, fromPref & "-" & toPref, toPref & "-" & fromPref)
-            Dim zone As String() = Find("ZONE", ymd, pair, 0)
+            Dim zone As String() = m_Rates.Find("ZONE", ymd, pair, 0)
             If zone Is Nothing Then Return 3
-            Dim kihonRow As String() = Rows("KIHON", ymd).Find(Function(r) r(2) = size AndAlso r(3) = zone(4))
+            Dim kihonRow As String() = m_Rates.Rows("KIHON", ymd).Find(Function(r) r(2) = size AndAlso r(3) = zone(4))
             If kihonRow Is Nothing Then Return 3
             Dim kihon As Integer = CInt(kihonRow(4))
 
@@ -102,7 +95,7 @@ Namespace PAKSUMlib.PAKSUM
             Dim horei As Integer = 0
             Dim horeiKbn As String = Text(horei_sbt)
             If horeiKbn <> String.Empty AndAlso horeiKbn <> "0" Then
-                Dim r As String() = Find("HOREI", ymd, horeiKbn, CInt(size))
+                Dim r As String() = m_Rates.Find("HOREI", ymd, horeiKbn, CInt(size))
                 If r Is Nothing Then Return 4
                 horei = CInt(r(4))
             End If
@@ -112,7 +105,7 @@ Namespace PAKSUMlib.PAKSUM
             Select Case Text(over_25kg_kbn)
                 Case "", "0"
                 Case "1"
-                    Dim r As String() = Find("JURYO", ymd, "1", 0)
+                    Dim r As String() = m_Rates.Find("JURYO", ymd, "1", 0)
                     If r Is Nothing Then Return 4
                     warimashi = CInt(r(4))
                 Case Else
@@ -123,7 +116,7 @@ Namespace PAKSUMlib.PAKSUM
             Dim sonota As Integer = 0
             Dim securityKbn As String = Text(kakitome_security_sbt)
             If securityKbn <> String.Empty AndAlso securityKbn <> "0" Then
-                Dim r As String() = Find("SECURITY", ymd, securityKbn, 0)
+                Dim r As String() = m_Rates.Find("SECURITY", ymd, securityKbn, 0)
                 If r Is Nothing Then Return 4
                 sonota = CInt(r(4))
             End If
@@ -135,7 +128,7 @@ Namespace PAKSUMlib.PAKSUM
                 Case "1"
                     Dim collect As Integer = daibiki_shinadai_kingaku + daibiki_shinashohizei_kingaku
                     If collect <= 0 Then Return 4
-                    Dim r As String() = Find("DAIBIKI", ymd, "1", collect)
+                    Dim r As String() = m_Rates.Find("DAIBIKI", ymd, "1", collect)
                     If r Is Nothing Then Return 4
                     daibiki = CInt(r(4))
                 Case Else
@@ -159,10 +152,10 @@ Namespace PAKSUMlib.PAKSUM
             inputs("yupack_doitsuwari_kbn") = Text(yupack_doitsuwari_kbn)
             inputs("yupack_seisakuwari_kbn") = Text(yupack_seisakuwari_kbn)
             Dim waribiki As Integer = 0
-            For Each r As String() In Rows("WARIBIKI", ymd)
+            For Each r As String() In m_Rates.Rows("WARIBIKI", ymd)
                 If inputs.ContainsKey(r(2)) AndAlso inputs(r(2)) = r(3) Then waribiki += CInt(r(4))
             Next
-            For Each r As String() In Rows("WARIBIKIRITSU", ymd)
+            For Each r As String() In m_Rates.Rows("WARIBIKIRITSU", ymd)
                 If inputs.ContainsKey(r(2)) AndAlso inputs(r(2)) = r(3) Then waribiki += kihon * CInt(r(4)) \ 100
             Next
 
@@ -177,7 +170,7 @@ Namespace PAKSUMlib.PAKSUM
             fukurounchin_amn = fukuro * yuso_kosu
             Daibiki_hikikae_amn = daibiki
             Dim total As Integer = Unchin_amn + fukurounchin_amn + Daibiki_hikikae_amn
-            Dim tax As String() = Find("TAX", ymd, "0", 0)
+            Dim tax As String() = m_Rates.Find("TAX", ymd, "0", 0)
             If tax IsNot Nothing Then unchinshohizei_amn = total * CInt(tax(4)) \ (100 + CInt(tax(4)))
             Ryosyu_amn = If(chakubarai, 0, total)
             Return 0
@@ -185,24 +178,6 @@ Namespace PAKSUMlib.PAKSUM
 
         Private Shared Function Text(ByVal value As String) As String
             Return If(value, String.Empty).Trim()
-        End Function
-
-        ' The rows of a section with the latest from_ymd on or before ymd.
-        Private Function Rows(ByVal section As String, ByVal ymd As String) As List(Of String())
-            Dim from As String = String.Empty
-            For Each r As String() In m_Rates
-                If r(0) = section AndAlso String.CompareOrdinal(r(1), ymd) <= 0 AndAlso String.CompareOrdinal(r(1), from) > 0 Then from = r(1)
-            Next
-            Return m_Rates.FindAll(Function(r) r(0) = section AndAlso r(1) = from)
-        End Function
-
-        ' The row of a section and key with the lowest limit that is at least value, or Nothing.
-        Private Function Find(ByVal section As String, ByVal ymd As String, ByVal key As String, ByVal value As Integer) As String()
-            Dim found As String() = Nothing
-            For Each r As String() In Rows(section, ymd)
-                If r(2) = key AndAlso CInt(r(3)) >= value AndAlso (found Is Nothing OrElse CInt(r(3)) < CInt(found(3))) Then found = r
-            Next
-            Return found
         End Function
 
     End Class

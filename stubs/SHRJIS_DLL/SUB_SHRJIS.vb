@@ -12,7 +12,7 @@
 '   nothing             -> "" and "", returns 1
 '   unknown dictionary or operation, or no dictionary file -> returns 9
 Imports System.Collections.Generic
-Imports System.IO
+Imports Stubs.Common
 
 Namespace SHRJIS_DLL
 
@@ -58,18 +58,8 @@ Namespace SHRJIS_DLL
         End Function
 
         Private Shared Function Load() As Boolean
-            Dim path As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(SUB_SHRJIS).Assembly.Location), "SHRJIS_DLL", "shrjis.txt")
-            If Not File.Exists(path) Then
-                m_Dic = Nothing
-                Return False
-            End If
-            m_Dic = New List(Of String())
-            For Each line As String In File.ReadAllLines(path, System.Text.Encoding.UTF8)
-                If line.Trim() = String.Empty OrElse line.StartsWith("#") Then Continue For
-                Dim f() As String = line.Split(ControlChars.Tab)
-                If f.Length >= 6 Then m_Dic.Add(f)
-            Next
-            Return True
+            m_Dic = ReadRows("SHRJIS_DLL", "shrjis.txt", 6)
+            Return m_Dic IsNot Nothing
         End Function
 
         Private Shared Function Search(ByVal tel As String, ByVal address As String, ByRef zipCd As String, ByRef jisCd As String) As Long

@@ -1,6 +1,7 @@
 ' Stand-in for ZIPSUMlib (the letter-mail rate engine, class ZIPSUM.cZIPSUM, called by
 ' Utility.UnchinCalculator.CalculateYubinUnchin). It prices one item with the rate table
-' ZIPSUMlib/zipsum.txt next to the stubs assembly (format and codes in its header).
+' ZIPSUMlib/zipsum.txt next to the stubs assembly (format and codes in its header; read by
+' stubs/Common/DataFile.vb, RateTable, shared with PAKSUMlib).
 ' INIT loads the table, close drops it. Sum returns 0 and the amounts, or, with every amount 0:
 '   1 sending date missing, not yyyyMMdd, or before the table; 2 unknown kind (yubin_sbt, thickness);
 '   3 weight below 0 or above the kind's heaviest class (or express class); 4 unknown or unusable option
@@ -13,24 +14,18 @@
 '   unchin = yuubinsyokei + kakitome + daibiki_hikikae + sonota; ryosyu = unchin;
 '   sikichi_jyuryo = the weight limit (grams) of the class used.
 Imports System.Collections.Generic
-Imports System.IO
+Imports Stubs.Common
 
 Namespace ZIPSUMlib.ZIPSUM
 
     Public Class cZIPSUM
 
-        ' Rate rows: section, from_ymd, key, limit, amount[, note]
-        Private m_Rates As List(Of String()) = Nothing
+        Private m_Rates As RateTable = Nothing
 
         Public Function INIT() As Integer
-            Dim path As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(cZIPSUM).Assembly.Location), "ZIPSUMlib", "zipsum.txt")
-            If Not File.Exists(path) Then Return 9
-            m_Rates = New List(Of String())
-            For Each line As String In File.ReadAllLines(path, System.Text.Encoding.UTF8)
-                If line.Trim() = String.Empty OrElse line.StartsWith("#") Then Continue For
-                Dim f() As String = line.Split(ControlChars.Tab)
-                If f.Length >= 5 Then m_Rates.Add(f)
-            Next
+            Dim rates As RateTable = RateTable.Load("ZIPSUMlib", "zipsum.txt")
+            If rates Is Nothing Then Return 9
+            m_Rates = rates
             Return 0
         End Function
 
@@ -59,17 +54,15 @@ Namespace ZIPSUMlib.ZIPSUM
 
             ' Sending date
             Dim ymd As String = If(hassou_ymd, String.Empty).Trim()
-            Dim d As DateTime
-            If Not DateTime.TryParseExact(ymd, "yyyyMMdd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then Return 1
-            If Rows("KIHON", ymd).Count = 0 Then Return 1
+            If Not m_Rates.Covers(ymd) Then Return 1
 
             ' Base fare by kind and weight class
             Dim kind As String = If(yubin_sbt, String.Empty).Trim()
             If kind = "1" AndAlso If(teikeigaikikakugai_flg, String.Empty).Trim() = "1" Then kind = "1K"
             If kind = "9" Then kind = "9-" & If(atsusa_sbt, String.Empty).Trim()
-            If Rows("KIHON", ymd).FindAll(Function(r) r(2) = kind).Count = 0 Then Return 2
+            If m_Rates.Rows("KIHON", ymd).FindAll(Function(r) r(2) = kind).Count = 0 Then Return 2
             If shohin_jyuryo_amn < 0 Then Return 3
-            Dim kihon As String() = Find("KIHON", ymd, kind, shohin_jyuryo_amn)
+            Dim kihon As String() = m_Rates.Find("KIHON", ymd, kind, shohin_jyuryo_amn)
             If kihon Is Nothing Then Return 3
             Dim kihonryokin As Integer = CInt(kihon(4))
             Dim sikichi As Integer = CInt(kihon(3))
@@ -80,17 +73,17 @@ Namespace ZIPSUMlib.ZIPSUM
             Select Case If(haitatsushitei_sbt, String.Empty).Trim()
                 Case "", "0"
                 Case "1"
-                    Dim r As String() = Find("SOKUTATSU", ymd, "1", shohin_jyuryo_amn)
+                    Dim r As String() = m_Rates.Find("SOKUTATSU", ymd, "1", shohin_jyuryo_amn)
                     If r Is Nothing Then Return 3
                     sokutatsushitei = CInt(r(4))
                 Case "2"
-                    Dim weekday As String() = Find("SHITEI", ymd, "0", 0)
+                    Dim weekday As String() = m_Rates.Find("SHITEI", ymd, "0", 0)
                     If weekday Is Nothing Then Return 4
                     sokutatsushitei = CInt(weekday(4))
                     Select Case If(haitatsushitei_yobi_sbt, String.Empty).Trim()
                         Case "", "0"
                         Case "1"
-                            Dim holiday As String() = Find("SHITEI", ymd, "1", 0)
+                            Dim holiday As String() = m_Rates.Find("SHITEI", ymd, "1", 0)
                             If holiday Is Nothing Then Return 4
                             warimashi = CInt(holiday(4)) - sokutatsushitei
                         Case Else
@@ -104,10 +97,10 @@ Namespace ZIPSUMlib.ZIPSUM
             Dim kakitome As Integer = 0
             Dim kakitomeKbn As String = If(kakitome_security_sbt, String.Empty).Trim()
             If kakitomeKbn <> String.Empty AndAlso kakitomeKbn <> "0" Then
-                Dim r As String() = Find("KAKITOME", ymd, kakitomeKbn, Math.Max(songaiyosyo_amn, 0))
+                Dim r As String() = m_Rates.Find("KAKITOME", ymd, kakitomeKbn, Math.Max(songaiyosyo_amn, 0))
                 If r Is Nothing Then Return 4
                 kakitome = CInt(r(4))
-                Dim kasan As String() = Find("KAKITOMEKASAN", ymd, kakitomeKbn, 0)
+                Dim kasan As String() = m_Rates.Find("KAKITOMEKASAN", ymd, kakitomeKbn, 0)
                 If kasan IsNot Nothing AndAlso songaiyosyo_amn > 10000 Then
                     Dim stepAmn As Integer = CInt(kasan(3))
                     kakitome += CInt(Math.Ceiling((songaiyosyo_amn - 10000) / stepAmn)) * CInt(kasan(4))
@@ -120,7 +113,7 @@ Namespace ZIPSUMlib.ZIPSUM
                 Case "", "0"
                 Case "1"
                     If daibiki_shinadai_kingaku <= 0 Then Return 4
-                    Dim r As String() = Find("DAIBIKI", ymd, "1", 0)
+                    Dim r As String() = m_Rates.Find("DAIBIKI", ymd, "1", 0)
                     If r Is Nothing Then Return 4
                     daibiki = CInt(r(4))
                 Case Else
@@ -139,24 +132,6 @@ Namespace ZIPSUMlib.ZIPSUM
             ryosyu_amn = unchin_amn
             sikichi_jyuryo_amn = sikichi
             Return 0
-        End Function
-
-        ' The rows of a section with the latest from_ymd on or before ymd.
-        Private Function Rows(ByVal section As String, ByVal ymd As String) As List(Of String())
-            Dim from As String = String.Empty
-            For Each r As String() In m_Rates
-                If r(0) = section AndAlso String.CompareOrdinal(r(1), ymd) <= 0 AndAlso String.CompareOrdinal(r(1), from) > 0 Then from = r(1)
-            Next
-            Return m_Rates.FindAll(Function(r) r(0) = section AndAlso r(1) = from)
-        End Function
-
-        ' The row of a section and key with the lowest limit that is at least value, or Nothing.
-        Private Function Find(ByVal section As String, ByVal ymd As String, ByVal key As String, ByVal value As Integer) As String()
-            Dim found As String() = Nothing
-            For Each r As String() In Rows(section, ymd)
-                If r(2) = key AndAlso CInt(r(3)) >= value AndAlso (found Is Nothing OrElse CInt(r(3)) < CInt(found(3))) Then found = r
-            Next
-            Return found
         End Function
 
     End Class
