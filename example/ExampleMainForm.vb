@@ -64,6 +64,7 @@ Public Class ExampleMainForm
         data.Columns.Add("電話番号")
         Dim grid As New FlexGridEx With {.Name = "grdSample"}
         grid.DataSource = data
+        grid.SortByTable(FormID, grid.Name)
         Dim result As DialogResult = New SubDispColumnChange(FormID, grid).ShowDialog()
         grid.SortByTable(FormID, grid.Name)
         Dim shown As New List(Of String)

@@ -72,6 +72,11 @@ Public Class AddressCodeTests
     End Sub
 
     <Fact>
+    Public Sub CustomerBarcode_TownNameAgainInBuildingKeepsHouseNumber()
+        Assert.Equal("99600053-1-1-12", Barcode("996-0005", "東京都千代田区", "本町３丁目１－１", "本町ビル１２Ｆ"))
+    End Sub
+
+    <Fact>
     Public Sub CustomerBarcode_NoValueForBlankZipZipEndingIn00OrUnknownZip()
         Assert.Equal("", Barcode(" ", "東京都千代田区", "丸の内１－１", ""))
         Assert.Equal("", Barcode("996-0100", "東京都千代田区", "丸の内１－１", ""))

@@ -205,6 +205,21 @@ Public Class DialogTests
         Assert.Equal(2, TestDb.Query("SELECT * FROM T070DispColumnChange WHERE pgid = 'DLGTEST' AND display = '0'").Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub SubDispColumnChange_WithoutPrivateColumns_LayoutComesBackWhole()
+        TestDb.Exec("DELETE FROM T070DispColumnChange WHERE pgid = 'DLGTEST2'")
+        Dim make As Func(Of Controls.FlexGridEx) = Function() New Controls.FlexGridEx With {.Name = "grdDlg", .ColumnInfo = "colA|列A" & vbLf & "colB|列B" & vbLf & "colC|列C"}
+        Drive(Of SubDispColumnChange)(Function() New SubDispColumnChange("DLGTEST2", make()).ShowDialog(),
+                                      Sub(f)
+                                          Ctl(Of ListView)(f, "lvwColumn").Items(1).Checked = False
+                                          Ctl(Of Button)(f, "cmdUpdate").PerformClick()
+                                      End Sub)
+        Dim g = make()
+        g.SortByTable("DLGTEST2", "grdDlg")
+        Assert.Equal({"列A", "列B", "列C"}, {g.Cols(1).Caption, g.Cols(2).Caption, g.Cols(3).Caption})
+        Assert.Equal({True, False, True}, {g.Cols(1).Visible, g.Cols(2).Visible, g.Cols(3).Visible})
+    End Sub
+
 #End Region
 
 #Region "J13 SubJyusyoForm, J14 SubJyusyoForm2"

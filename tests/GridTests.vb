@@ -104,6 +104,46 @@ Public Class GridTests
         End Using
     End Sub
 
+    ''' <summary>A left click in the middle of grid cell (row, col), as the view receives it.</summary>
+    Private Shared Sub ClickCell(ByVal g As FlexGridEx, ByVal row As Integer, ByVal col As Integer)
+        Dim rc As Drawing.Rectangle = g.GetCellRect(row, col, True)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
+        For Each name As String In {"OnMouseDown", "OnMouseUp", "OnMouseClick", "OnClick"}
+            CallProtected(ViewOf(g), name, e)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FlexGridEx_ClickOnTickCell_TicksAndUnticksTheRow()
+        Dim chk As New CheckBox
+        Dim g As New FlexGridEx With {.Size = New Drawing.Size(400, 300), .AutoGenerateColumns = False}
+        g.ColumnInfo = "選択|選択|40" & vbLf & "code|コード" & vbLf & "name|名前"
+        g.AllCheckBox = chk
+        Using f As Form = Place(g, chk)
+            g.DataSource = Goods(True)
+            Assert.IsType(Of DataGridViewCheckBoxColumn)(ViewOf(g).Columns("選択"))
+            ClickCell(g, 2, 1)
+            Assert.Equal(True, g(2, "選択"))
+            Assert.Equal(1, g.GetSelectCount())
+            ClickCell(g, 2, 1)
+            Assert.Equal(False, g(2, "選択"))
+            Assert.Equal(0, g.GetSelectCount())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FlexGridEx_SetSelectCountShowsCountInItsLabel()
+        Dim lbl As New Label
+        Dim g As New FlexGridEx With {.SelectCount = lbl}
+        g.ColumnInfo = "code" & vbLf & "name"
+        Using f As Form = Place(g, lbl)
+            g.DataSource = Goods(False)
+            g.Rows(1).Selected = True
+            g.SetSelectCount()
+            Assert.Equal("選択件数：1", lbl.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FlexGridEx_ReadOnlyLocksOnlyEditableColumnsAndKeepsTicks()
         Dim g As New FlexGridEx

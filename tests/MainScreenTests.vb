@@ -157,9 +157,10 @@ Public Class MainScreenTests
         Public A As New EditText With {.Name = "A"}
         Public B As New EditText With {.Name = "B"}
         Public C As New EditText With {.Name = "C"}
+        Public Chk As New CheckBoxEx With {.Name = "chkD"}
         Public Toggle As New CheckBox With {.Name = "chkToggle"}
         Protected Overrides Sub Initialize()
-            For Each t As EditText In {A, B, C}
+            For Each t As Control In New Control() {A, B, C, Chk}
                 Controls.Add(t)
                 m_Controls.Add(t)
             Next
@@ -203,6 +204,15 @@ Public Class MainScreenTests
         Assert.Same(f.A, f.ActiveControl)
         f.A.Text = "NG"
         Press(f.A, Keys.Down)
+        Assert.Same(f.A, f.ActiveControl)
+    End Sub
+
+    <Fact>
+    Public Sub Navigation_DownOnCheckBoxEx_MovesToNextField()
+        Dim f = ShowEntry()
+        f.Chk.Focus()
+        Dim msg As Message = Message.Create(f.Chk.Handle, &H100, New IntPtr(CInt(Keys.Down)), IntPtr.Zero)
+        Assert.True(f.Chk.PreProcessMessage(msg))
         Assert.Same(f.A, f.ActiveControl)
     End Sub
 

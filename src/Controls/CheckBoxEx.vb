@@ -6,6 +6,7 @@ Namespace Controls
     <DesignerCategory("code")> _
     Public Class CheckBoxEx
         Inherits CheckBox
+        Implements IControlEx
 
         Public Event KeyDownDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Public Event KeyDownUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
@@ -14,6 +15,44 @@ Namespace Controls
 
         ''' <summary>カスタマイズ禁止ならFalse</summary>
         Public Overridable Property CanCustomilze As Boolean = True
+
+        Public ReadOnly Property Id() As String Implements IControlEx.Id
+            Get
+                Return Me.Name
+            End Get
+        End Property
+
+        Public Property Group() As GroupKey = GroupKey.None Implements IControlEx.Group
+
+        Public Property GuideText() As String Implements IControlEx.GuideText
+
+        Public Function SetFocus() As Boolean Implements IControlEx.SetFocus
+            If CanGotFocus Then
+                Me.Focus()
+                Return True
+            Else
+                Return False
+            End If
+        End Function
+
+        Public ReadOnly Property CanGotFocus As Boolean Implements IControlEx.CanGotFocus
+            Get
+                Return Me.Visible And Me.Enabled
+            End Get
+        End Property
+
+        ''' <summary>チェック状態（空文字はFalse）</summary>
+        Public Overridable Property Value() As Object Implements IControlEx.Value
+            Get
+                Return Me.Checked
+            End Get
+            Set(ByVal Value As Object)
+                If Value.ToString = "" Then
+                    Value = False
+                End If
+                Me.Checked = CType(Value, Boolean)
+            End Set
+        End Property
 
         ''' <summary>
         ''' 上下キーは KeyDownUp / KeyDownDown に渡す

@@ -139,6 +139,20 @@ Namespace Controls
 
 #End Region
 
+#Region " 選択件数"
+        ''' <summary>
+        ''' 選択件数
+        ''' </summary>
+        Public Property SelectCount() As Label
+            Get
+                Return _txtSelCount
+            End Get
+            Set(ByVal value As Label)
+                _txtSelCount = value
+            End Set
+        End Property
+#End Region
+
 #Region " 全選択"
         ''' <summary>
         ''' 全選択用チェックボックス
@@ -473,20 +487,18 @@ Namespace Controls
         ''' <param name="gridNM"></param>
         ''' <remarks></remarks>
         Public Sub SortByTable(ByVal pgID As String, ByVal gridNM As String)
-            ' Settings give, per column caption rather than Name, a position "sort" and visibility
+            ' Settings give, per column caption rather than Name, an order "sort" and visibility
             ' "display", "1" meaning visible. An empty result leaves the grid as it is.
             Dim dt As DataTable = Entity.T070DispColumnChange.GetColumns(pgID, gridNM)
             If dt.Rows.Count = 0 Then
                 Return
             End If
             Dim columnnm, display As String
-            Dim sortnum As Integer
             ' Any error stops the loop and leaves the columns partly rearranged.
             Try
 
                 For i As Integer = 0 To dt.Rows.Count - 1
                     columnnm = DBHelper.GetString(dt.Rows(i).Item("columnnm")).Trim
-                    sortnum = DBHelper.GetInt(dt.Rows(i).Item("sort"))
 
                     display = DBHelper.GetString(dt.Rows(i).Item("display")).Trim
 
@@ -495,12 +507,13 @@ Namespace Controls
                     For Each c As C1.Win.C1FlexGrid.Column In Me.Cols
                         If c.Caption.Equals(columnnm) Then
 
-                            ' Column 0 is fixed and column 1 is kept for the tick column, so sort
-                            ' 0 lands at 2 with a "選択" column and at 1 without.
+                            ' Column 0 is fixed and column 1 is kept for the tick column, so the
+                            ' first saved column lands at 2 with a "選択" column and at 1 without,
+                            ' the rest after it in saved order.
                             If Me.Cols(1).Name.Equals("選択") Then
-                                c.Move(sortnum + 2)
+                                c.Move(i + 2)
                             Else
-                                c.Move(sortnum + 1)
+                                c.Move(i + 1)
                             End If
 
                             If display.Equals("1") Then

@@ -391,11 +391,11 @@ Namespace Utility
 				If String.IsNullOrEmpty(s) Then
 					targetChar = String.Format("{0}", city)
 				Else
-					targetChar = String.Format("{0}.*{1}", city, s)
+					targetChar = String.Format("{0}.*?{1}", city, s)
 				End If
 
-				' city and s are used as regex patterns, and the greedy .* removes everything from
-				' the first city match to the last match of s. Example: "東京都千代田区丸の内１丁目２番" with
+				' city and s are used as regex patterns, and the lazy .*? removes everything from
+				' the first city match to the first match of s after it. Example: "東京都千代田区丸の内１丁目２番" with
 				' 千代田区 and 丸の内 leaves "東京都１丁目２番". The prefecture later becomes a hyphen and is
 				' stripped. When nothing matches, the whole address is kept.
 				replaceText = Regex.Replace(value, targetChar, String.Empty)

@@ -24,7 +24,8 @@
 ' the data column of its Name; a listed column without a data column stays empty. Data columns not listed
 ' are left out, as with AutoGenerateColumns = False, unless ColumnInfo listed no column at all or
 ' AutoGenerateColumns is True: then they are added at the end, visible, captioned with their names.
-' StyleInfo is kept but not used.
+' A Boolean data column shows check boxes; a left click on one ticks or unticks it between BeforeEdit and
+' AfterEdit. StyleInfo is kept but not used.
 Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports System.Data
@@ -148,6 +149,9 @@ Namespace C1.Win.C1FlexGrid
                     c.Generated = True
                 End If
                 If c IsNot Nothing Then
+                    If dc.DataType Is GetType(Boolean) Then
+                        _cols.UseCheckBoxes(c)
+                    End If
                     c.ViewColumn.DataPropertyName = dc.ColumnName
                 End If
             Next
@@ -641,6 +645,18 @@ Namespace C1.Win.C1FlexGrid
             OnBeforeEdit(New RowColEventArgs(e.RowIndex + 1, c))
         End Sub
 
+        ''' <summary>A click on a check box cell: BeforeEdit, the tick turned over, AfterEdit; nothing where editing is off.</summary>
+        Friend Sub ViewToggleCheck(ByVal viewRow As Integer, ByVal viewCol As Integer)
+            Dim c As Integer = _cols.IndexOfView(viewCol)
+            If Not _allowEditing OrElse Not _cols(c).AllowEditing Then
+                Return
+            End If
+            Dim v As Object = Item(viewRow + 1, c)
+            OnBeforeEdit(New RowColEventArgs(viewRow + 1, c))
+            Item(viewRow + 1, c) = Not (TypeOf v Is Boolean AndAlso CBool(v))
+            OnAfterEdit(New RowColEventArgs(viewRow + 1, c))
+        End Sub
+
         Private Sub View_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
             OnAfterEdit(New RowColEventArgs(e.RowIndex + 1, _cols.IndexOfView(e.ColumnIndex)))
         End Sub
@@ -787,6 +803,18 @@ Namespace C1.Win.C1FlexGrid
             RestoreCancelledMove()
             Return done
         End Function
+
+        ''' <summary>A left click on a check box cell ticks or unticks it at once, as FlexGrid does.</summary>
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            Dim h As HitTestInfo = HitTest(e.X, e.Y)
+            If e.Button = MouseButtons.Left AndAlso h.Type = DataGridViewHitTestType.Cell AndAlso _
+                    TypeOf Columns(h.ColumnIndex) Is DataGridViewCheckBoxColumn Then
+                _owner.ViewToggleCheck(h.RowIndex, h.ColumnIndex)
+                _owner.ViewMouseDown(e)
+                Return
+            End If
+            MyBase.OnMouseDown(e)
+        End Sub
 
         Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseClick(e)

@@ -211,13 +211,36 @@ Namespace C1.Win.C1FlexGrid
             Return c
         End Function
 
+        ''' <summary>Shows the column's cells as check boxes, as FlexGrid shows a Boolean data column.</summary>
+        Friend Sub UseCheckBoxes(ByVal col As Column)
+            Dim old As DataGridViewColumn = col.ViewColumn
+            If TypeOf old Is DataGridViewCheckBoxColumn Then
+                Return
+            End If
+            Dim vc As New DataGridViewCheckBoxColumn()
+            vc.Name = old.Name
+            vc.HeaderText = old.HeaderText
+            vc.SortMode = old.SortMode
+            vc.Width = old.Width
+            vc.Visible = old.Visible
+            Dim at As Integer = old.Index
+            _grid.View.Columns.Remove(old)
+            _grid.View.Columns.Insert(at, vc)
+            col.ViewColumn = vc
+            SyncDisplayOrder()
+        End Sub
+
         Friend Sub Remove(ByVal col As Column)
             _grid.View.Columns.Remove(col.ViewColumn)
             _list.Remove(col)
             col.Detach()
         End Sub
 
+        ''' <summary>Moves a column to index 1 .. Count - 1; any other index leaves the columns as they were.</summary>
         Friend Sub MoveColumn(ByVal col As Column, ByVal index As Integer)
+            If index < 1 OrElse index >= _list.Count Then
+                Throw New ArgumentOutOfRangeException("index")
+            End If
             _list.Remove(col)
             _list.Insert(index, col)
             SyncDisplayOrder()
@@ -254,10 +277,13 @@ Namespace C1.Win.C1FlexGrid
             _view = view
         End Sub
 
-        Friend ReadOnly Property ViewColumn() As DataGridViewColumn
+        Friend Property ViewColumn() As DataGridViewColumn
             Get
                 Return _view
             End Get
+            Set(ByVal value As DataGridViewColumn)
+                _view = value
+            End Set
         End Property
 
         Friend Sub Detach()
