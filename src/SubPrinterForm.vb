@@ -47,7 +47,7 @@ Public Class SubPrinterForm
         ' Row 0 is the header, so RowSel below 1 means no printer is chosen; the dialog stays open
         ' because DialogResult is left unset.
         If Me.frgGrid.RowSel < 1 Then
-            MessageBox.Show(Utility.MessageManger.GetMessage("E0742019009", "記事"), "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Utility.MessageManger.GetMessage("E0742019009", "プリンタ"), "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             ' The cast needs the grid bound to a DataTable or DataView so each row's DataSource is
             ' a DataRowView; any other source throws here.
