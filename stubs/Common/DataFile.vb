@@ -25,6 +25,11 @@ Namespace Stubs.Common
             Return rows
         End Function
 
+        ''' <summary>An input code as the rate engines compare it: trimmed, Nothing as empty.</summary>
+        Friend Function Text(ByVal value As String) As String
+            Return If(value, String.Empty).Trim()
+        End Function
+
     End Module
 
     ''' <summary>A rate table of rows: section, from_ymd, key, limit, amount[, note].</summary>

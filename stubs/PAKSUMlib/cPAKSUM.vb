@@ -176,10 +176,6 @@ Namespace PAKSUMlib.PAKSUM
             Return 0
         End Function
 
-        Private Shared Function Text(ByVal value As String) As String
-            Return If(value, String.Empty).Trim()
-        End Function
-
     End Class
 
 End Namespace

@@ -53,13 +53,13 @@ Namespace ZIPSUMlib.ZIPSUM
             If m_Rates Is Nothing Then Return 9
 
             ' Sending date
-            Dim ymd As String = If(hassou_ymd, String.Empty).Trim()
+            Dim ymd As String = Text(hassou_ymd)
             If Not m_Rates.Covers(ymd) Then Return 1
 
             ' Base fare by kind and weight class
-            Dim kind As String = If(yubin_sbt, String.Empty).Trim()
-            If kind = "1" AndAlso If(teikeigaikikakugai_flg, String.Empty).Trim() = "1" Then kind = "1K"
-            If kind = "9" Then kind = "9-" & If(atsusa_sbt, String.Empty).Trim()
+            Dim kind As String = Text(yubin_sbt)
+            If kind = "1" AndAlso Text(teikeigaikikakugai_flg) = "1" Then kind = "1K"
+            If kind = "9" Then kind = "9-" & Text(atsusa_sbt)
             If m_Rates.Rows("KIHON", ymd).FindAll(Function(r) r(2) = kind).Count = 0 Then Return 2
             If shohin_jyuryo_amn < 0 Then Return 3
             Dim kihon As String() = m_Rates.Find("KIHON", ymd, kind, shohin_jyuryo_amn)
@@ -70,7 +70,7 @@ Namespace ZIPSUMlib.ZIPSUM
             ' Express, or a designated delivery day (a Sunday/holiday day costs more)
             Dim sokutatsushitei As Integer = 0
             Dim warimashi As Integer = 0
-            Select Case If(haitatsushitei_sbt, String.Empty).Trim()
+            Select Case Text(haitatsushitei_sbt)
                 Case "", "0"
                 Case "1"
                     Dim r As String() = m_Rates.Find("SOKUTATSU", ymd, "1", shohin_jyuryo_amn)
@@ -80,7 +80,7 @@ Namespace ZIPSUMlib.ZIPSUM
                     Dim weekday As String() = m_Rates.Find("SHITEI", ymd, "0", 0)
                     If weekday Is Nothing Then Return 4
                     sokutatsushitei = CInt(weekday(4))
-                    Select Case If(haitatsushitei_yobi_sbt, String.Empty).Trim()
+                    Select Case Text(haitatsushitei_yobi_sbt)
                         Case "", "0"
                         Case "1"
                             Dim holiday As String() = m_Rates.Find("SHITEI", ymd, "1", 0)
@@ -95,7 +95,7 @@ Namespace ZIPSUMlib.ZIPSUM
 
             ' Registered mail: fee, plus the addition for each started step of declared value above 10000 yen
             Dim kakitome As Integer = 0
-            Dim kakitomeKbn As String = If(kakitome_security_sbt, String.Empty).Trim()
+            Dim kakitomeKbn As String = Text(kakitome_security_sbt)
             If kakitomeKbn <> String.Empty AndAlso kakitomeKbn <> "0" Then
                 Dim r As String() = m_Rates.Find("KAKITOME", ymd, kakitomeKbn, Math.Max(songaiyosyo_amn, 0))
                 If r Is Nothing Then Return 4
@@ -109,7 +109,7 @@ Namespace ZIPSUMlib.ZIPSUM
 
             ' Cash on delivery
             Dim daibiki As Integer = 0
-            Select Case If(daibiki_sbt, String.Empty).Trim()
+            Select Case Text(daibiki_sbt)
                 Case "", "0"
                 Case "1"
                     If daibiki_shinadai_kingaku <= 0 Then Return 4
