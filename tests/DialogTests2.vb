@@ -171,7 +171,7 @@ Public Class DialogTests2
             Assert.Equal(installed.Rows(0)("printer_nm"), row.printer_nm)
             Assert.Equal(installed.Rows(0)("tray_nm").ToString(), row.tray_nm)
         Else
-            ' no printer on this machine: nothing to choose, the code's own message (it says 記事), and Cancel
+            ' no printer on this machine: nothing to choose, the code's own message, and Cancel
             Assert.Equal("エラー:プリンタが選択されていません。", msg)
             Assert.Equal(DialogResult.Cancel, r)
             Assert.Null(row.printer_nm)
