@@ -600,11 +600,11 @@ Partial Public Class BaseControl
         For Each ctl As IControlEx In m_Controls
 
             If ctl.GetType.Equals(GetType(FlexGridEx)) Then
-                Exit Sub
+                Continue For
             End If
 
             If ctl.GetType.Equals(GetType(RadioButtonEx)) Then
-                Exit Sub
+                Continue For
             End If
 
             ' Controls in GroupKey.None are cleared along with any requested group.
