@@ -928,8 +928,11 @@ Namespace Biz
                     If Not lstFilesToBackup Is Nothing Then
                         Dim ZipEx As New C1ZipFile
                         ZipEx.Create(IO.Path.Combine(backuppath, strZipFileName))
-                        ZipEx.Entries.Add(lstFilesToBackup)
-                        ZipEx.Close()
+                        Try
+                            ZipEx.Entries.Add(lstFilesToBackup)
+                        Finally
+                            ZipEx.Close()
+                        End Try
                     End If
                 Else
                     ' The .bak name uses the same stem as the zip. It is deleted after zipping, so
@@ -963,10 +966,13 @@ Namespace Biz
                         If File.Exists(BakFilePath) Then
                             Dim ZipEx As New C1ZipFile
                             ZipEx.Create(IO.Path.Combine(backuppath, strZipFileName))
-                            ZipEx.Entries.Add(BakFilePath)
+                            Try
+                                ZipEx.Entries.Add(BakFilePath)
 
-                            ZipEx.Close()
-                            Core.DeleteFile(BakFilePath)
+                            Finally
+                                ZipEx.Close()
+                                Core.DeleteFile(BakFilePath)
+                            End Try
 
                         End If
                     End If
