@@ -581,6 +581,8 @@ Namespace Configuration
                 MemberDic.ReservLnkageUtlPbyFlg = Core.ReplaceNullValueAsString(dr("ReservLnkageUtlPbyFlg"), String.Empty)
                 '利用ユーティリティー制限（一体型ラベル機能）
                 MemberDic.FixLnkageUtlPbyFlg = Core.ReplaceNullValueAsString(dr("FixLnkageUtlPbyFlg"), String.Empty)
+            Else
+                ClearMemberDic()
             End If
         End Sub
 
@@ -692,6 +694,9 @@ Namespace Configuration
 
             dtmVardata = T070VerInf.GetMasterVer(New String() {"01", "02"}, "")
             memberDr = T070MemberDic.GetCurrentComMemberInfo()
+            If memberDr Is Nothing Then
+                memberDr = T070MemberDic.GetCurrentComMemberInfoPrev()
+            End If
 
             Dim MsHost As Net.IPHostEntry = Net.Dns.GetHostEntry(Net.Dns.GetHostName())
             Dim MyIPAddress As Net.IPAddress = MsHost.AddressList(0)
@@ -750,7 +755,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■ＤＢ種別")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("db_sbt"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("db_sbt"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -766,7 +771,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■動作区分")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("env_kbn"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("env_kbn"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -782,7 +787,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■追跡情報連携停止")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("acd_status_lbk_xst"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("acd_status_lbk_xst"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -798,7 +803,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■電話帳ＣＤ利用区分")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("tel_dic_use_kbn"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("tel_dic_use_kbn"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -814,7 +819,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■コンビニ等受取利用有無")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("mlt_add_mode_kbn"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("mlt_add_mode_kbn"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -830,7 +835,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■一体型ラベルピッキングリスト付")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("ReservLnkageUtlPbyFlg"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("ReservLnkageUtlPbyFlg"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -846,7 +851,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■一体型ラベル払込取扱票付")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("FixLnkageUtlPbyFlg"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("FixLnkageUtlPbyFlg"))) Then
 
                     sbSysInfo.AppendLine("")
 
@@ -862,7 +867,7 @@ Namespace Configuration
                 sbSysInfo.AppendLine()
 
                 sbSysInfo.AppendLine("■発送予約データ連携")
-                If String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("QRCodePriChrUtlPbyFlg"))) Then
+                If memberDr Is Nothing OrElse String.IsNullOrEmpty(Byd.Connection.DBHelper.GetString(memberDr("QRCodePriChrUtlPbyFlg"))) Then
 
                     sbSysInfo.AppendLine("")
 
