@@ -170,14 +170,16 @@ Namespace Controls
 
             '数値整形する
             If Not (Me.Format Is String.Empty) Or Not (Me.Format = "") Then
-                ' NumericFormat throws for text it cannot convert, and that exception is not
-                ' caught here.
-                Dim strNumeric As String = Me.NumericFormat(Me.Text)
+                ' NumericFormat throws for text it cannot convert; such text is left as typed.
+                Try
+                    Dim strNumeric As String = Me.NumericFormat(Me.Text)
 
-                If Me.Text <> strNumeric Then
-                    m_IsTextChangedAfterFocusChanged = True
-                    Me.Text = strNumeric
-                End If
+                    If Me.Text <> strNumeric Then
+                        m_IsTextChangedAfterFocusChanged = True
+                        Me.Text = strNumeric
+                    End If
+                Catch
+                End Try
             End If
 
             MyBase.OnLostFocus(e)
@@ -492,8 +494,16 @@ Namespace Controls
             'クリップボード内がカンマ付きの数値であるため、Replaceメソッドでカンマを取り除く
             strClipText = Replace(Utility.ClipboardUtility.GetClipboardText, ",", "")
 
+            If Me.ReadOnly Then
+                Return False
+            End If
+
             '数値の場合
             If Not IsNumberText(strClipText) Then
+                Return False
+            End If
+
+            If Me.AllowMinus = False And strClipText.IndexOf("-") > (-1) Then
                 Return False
             End If
 
