@@ -386,9 +386,10 @@ Namespace Controls
                 m_doCheck = False
 
             Catch ex As Exception
+            Finally
+                ' Errors above are ignored, so the base event is always raised.
+                MyBase.OnAfterSelChange(e)
             End Try
-            ' Errors above are ignored, so the base event is always raised.
-            MyBase.OnAfterSelChange(e)
         End Sub
 #End Region
 
