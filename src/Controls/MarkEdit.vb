@@ -58,7 +58,7 @@ Namespace Controls
                     MyBase.Text = Me.MarkFormat(value)
                 Else
                     '=====入力中のデータなのでフォーマット形式を取り除く
-                    If Me.FormatSign <> "" Then
+                    If Me.FormatSign <> "" AndAlso value IsNot Nothing Then
                         ' While the box has focus, every assigned value loses its separators, so
                         ' the text being edited never holds '-'.
                         MyBase.Text = value.Replace(Me.FormatSign, "")
