@@ -146,7 +146,7 @@ Namespace Controls
             End Get
             Set(ByVal Value As Object)
                 'CLEARされない不具合対応
-                If Value.ToString = "" Then
+                If Value Is Nothing OrElse Value.ToString = "" Then
                     Value = False
                 End If
                 ' Other values go through VB Boolean conversion: True/False, "True"/"False", or a
