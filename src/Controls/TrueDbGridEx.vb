@@ -71,14 +71,14 @@ Namespace Controls
 
 
         ''' <summary>
-        ''' The getter always returns Nothing. Setting Nothing unbinds DataSource.
+        ''' The getter always returns Nothing. Setting Nothing or an empty string unbinds DataSource.
         ''' </summary>
         Public Overridable Property Value() As Object Implements IControlEx.Value
             Get
                 Return Nothing
             End Get
             Set(ByVal Value As Object)
-                If Value = Nothing Then
+                If Value Is Nothing OrElse Value.Equals(String.Empty) Then
                     Me.DataSource = Nothing
                 End If
             End Set
@@ -180,12 +180,14 @@ Namespace Controls
         End Sub
 
         ''' <summary>
-        ''' Converts the pointer's y into a row index. Example: with CaptionHeight 20 and RowHeight
-        ''' 17, y 75 gives (75-20)/18 = 3.05, truncated to 3. Truncation is toward zero, so y 10
-        ''' also gives 0.
+        ''' Converts the pointer's y into a row index. Example: with CaptionHeight 20, RowHeight
+        ''' 17 and no scrolling, y 75 gives (75-20)/18 = 3.05, truncated to 3. Truncation is toward
+        ''' zero, so y 10 also gives 0. The first visible row is added, and the result is kept
+        ''' within the existing rows.
         ''' </summary>
         Private Function HitTestRow(ByVal x As Integer, ByVal y As Integer) As Integer
-            Return CInt(Math.Truncate((y - Me.CaptionHeight) / (Me.RowHeight + 1)))
+            Dim r As Integer = Math.Max(0, CInt(Math.Truncate((y - Me.CaptionHeight) / (Me.RowHeight + 1)))) + Me.FirstRow
+            Return Math.Max(0, Math.Min(r, Me.Splits(0).Rows.Count - 1))
         End Function
 
         Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)

@@ -329,6 +329,13 @@ Namespace C1.Win.C1TrueDBGrid
             End Set
         End Property
 
+        ''' <summary>Index of the first visible data row.</summary>
+        Public ReadOnly Property FirstRow() As Integer
+            Get
+                Return Math.Max(0, _view.FirstDisplayedScrollingRowIndex)
+            End Get
+        End Property
+
         ''' <summary>Height of the column header band above the first data row.</summary>
         Public Property CaptionHeight() As Integer
             Get
