@@ -19,7 +19,7 @@ Namespace Entity
             'SQL
             strbSql.AppendLine(" SELECT              ")
             strbSql.AppendLine(" A.AirPrtLggAcePleNme AS DISPLAY_MEMBER")
-            strbSql.AppendLine(" , + ',' + A.DelvryDayNumPslNum + ',' + A.DelvryDayNumOBsCod AS VALUE_MEMBER")
+            strbSql.AppendLine(" ,A.AirPrtPslNum + ',' + A.DelvryDayNumPslNum + ',' + A.DelvryDayNumOBsCod AS VALUE_MEMBER")
             strbSql.AppendLine(" ,A.AirPrtPslNum                ")
             strbSql.AppendLine("  ,A.AirPrtLggAcePleNme         ")
 
