@@ -230,7 +230,11 @@ Namespace Entity
 
                         Else
 
-                            sql.Append("     d.AfnPstDelvryDayNumClaSmlSizNrm    as code ")
+                            If AmPmKbn = "01" Then
+                                sql.Append("     d.MorPstDelvryDayNumClaSmlSizNrm    as code ")
+                            Else
+                                sql.Append("     d.AfnPstDelvryDayNumClaSmlSizNrm    as code ")
+                            End If
                             haiZonKbn = "0"
 
                         End If
@@ -360,6 +364,8 @@ Namespace Entity
 
 
                     If haiZonKbn = "0" And String.IsNullOrEmpty(depocode) Then
+                        Return False
+                    ElseIf haiZonKbn <> "0" AndAlso (depocode Is Nothing OrElse depocode.Length < 2) Then
                         Return False
                     End If
 
@@ -694,7 +700,7 @@ Namespace Entity
 
                     End If
 
-                    If flgHaitatsushitei_ymd = True And play_ymd <> String.Empty Then
+                    If flgPlay_ymd = True And play_ymd <> String.Empty Then
                         Dim play_str As String = play_ymd.Replace("/", String.Empty)
                         Dim play_ymd2 As DateTime = DateTime.Parse(play_str.Substring(0, 4) + "/" + play_str.Substring(4, 2) + "/" + play_str.Substring(6, 2))
                         If sakujitu_ymd > play_ymd2 Then
