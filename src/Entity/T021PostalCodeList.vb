@@ -119,7 +119,7 @@ Namespace Entity
             End If
             ' With no prefecture, city or search term, 1=2 forces an empty result instead of
             ' returning every valid row.
-            If todofuken.Equals(String.Empty) And simura.Equals(String.Empty) And searchCode.Equals(String.Empty) Then
+            If String.IsNullOrEmpty(todofuken) And String.IsNullOrEmpty(simura) And String.IsNullOrEmpty(searchCode) Then
                 Str.AppendLine(" AND 1=2 ")
             End If
             ' Rows sharing one postcode come back in PslNumSNo order.
