@@ -261,9 +261,9 @@ Namespace Entity
 
             Dim sql As New StringBuilder
 
-            ' Unlike the overload above, this query has no DISTINCT, so a customer row comes back
-            ' once per matching D, DT and C combination and callers see every repeat.
-            sql.AppendLine(" SELECT              ")
+            ' As in the overload above, DISTINCT keeps a customer row from coming back once per
+            ' matching D, DT and C combination.
+            sql.AppendLine(" SELECT  DISTINCT    ")
             sql.AppendLine(" M.*                 ")
             sql.AppendLine(" FROM                ")
             sql.AppendLine(" T030CmnSpayCstmerMst AS M")
