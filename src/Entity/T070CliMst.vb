@@ -1460,6 +1460,8 @@ Namespace Entity
                         sql.AppendLine(" AND MK.kokyaku_goirai_sbt = '1' ")
                     Case "2"
                         sql.AppendLine(" AND MK.kokyaku_otodoke_sbt = '1' ")
+                    Case "3"
+                        sql.AppendLine(" AND MK.kokyaku_syuka_sbt = '1' ")
                 End Select
             End If
 
@@ -1556,7 +1558,7 @@ Namespace Entity
             '---以上手動に切り替え。2022BYD仕様変更対応 end----
             sql.AppendLine(" FROM                ")
             sql.AppendLine(" T070CliMst  AS MK   ")
-            sql.AppendLine(" WHERE 1 = 2         ")
+            sql.AppendLine(" WHERE 1 = 1         ")
             sql.AppendLine(" AND MK.com_member_id = " & SqlHelper.GetSqlCharForString(SystemContext.ComMemberID))
             sql.AppendLine(" AND MK.com_pc_id = " & SqlHelper.GetSqlCharForString(SystemContext.ComPcID))
 
