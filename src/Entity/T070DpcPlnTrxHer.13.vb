@@ -12,7 +12,7 @@ Partial Public Class T070DpcPlnTrxHer
     Public Sub InsertDetailData(ByVal dAccess As DataAccess, ByVal LstDeatil As System.Collections.ArrayList)
 
         Dim strSQL As New System.Text.StringBuilder
-        ' Starting at Nothing lets the Finally block tell whether a query was ever created.
+        ' Starting at Nothing lets the Finally block tell whether a query is still open.
         Dim preDetail As PreparedQuery = Nothing
 
         Dim iCount As Integer = 0
@@ -106,6 +106,8 @@ Partial Public Class T070DpcPlnTrxHer
                 preDetail = dAccess.CreatePreparedQuery(strSQL.ToString)
 
                 preDetail.ExecuteNoQuery()
+                preDetail.Dispose()
+                preDetail = Nothing
 
                 iCount = iCount + 1
 
