@@ -69,6 +69,8 @@ Partial Public Class T070DpcPlnTrxHer
                 ' A failure ends the loop. Rows already updated in earlier passes are not undone
                 ' by this method.
                 pQuery.ExecuteNoQuery()
+                pQuery.Dispose()
+                pQuery = Nothing
             Next
             Return
         Catch ex As Exception
