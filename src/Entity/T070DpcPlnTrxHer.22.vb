@@ -417,6 +417,9 @@ Namespace Entity
                 prestate.ExecuteNoQuery()
             Catch ex As Exception
                 Throw ex
+            Finally
+                'プリペアドステートメントのクローズ
+                If Not prestate Is Nothing Then prestate.Dispose()
             End Try
         End Sub
         ''' <summary>
@@ -460,6 +463,9 @@ Namespace Entity
 
             Catch ex As Exception
                 Throw ex
+            Finally
+                'プリペアドステートメントのクローズ
+                If Not prestate Is Nothing Then prestate.Dispose()
             End Try
 
         End Sub
