@@ -79,9 +79,9 @@ Namespace Entity
                                    " + IIf(T070DpcPlnTrxHer_1.todoke_kokyaku_adr2 Is Null,'',rtrim(T070DpcPlnTrxHer_1.todoke_kokyaku_adr2)) " & _
                                    " + IIf(T070DpcPlnTrxHer_1.todoke_kokyaku_adr3 Is Null,'',rtrim(T070DpcPlnTrxHer_1.todoke_kokyaku_adr3)) AS kokyaku_adr  ")
                 End If
-                ' Each group is ranked by the earliest update date among its rows. The outer ORDER
+                ' Each group is ranked by the latest update date among its rows. The outer ORDER
                 ' BY sorts on that value, newest first.
-                sql.AppendLine(" ,MIN(T070DpcPlnTrxHer_3.koshin_ymd) AS koshin_ymd")
+                sql.AppendLine(" ,MAX(T070DpcPlnTrxHer_3.koshin_ymd) AS koshin_ymd")
                 sql.AppendLine(" FROM                ")
                 sql.AppendLine(" T070DpcPlnTrxHer_1  ")
                 sql.AppendLine(",T070DpcPlnTrxHer_2  ")
@@ -218,11 +218,10 @@ Namespace Entity
                     If query.Fill(dt) > 0 Then
                     End If
                 End Using
-                ' i is reused here as the fetched row count, the first index the loop removes.
-                i = dt.Rows.Count
+                ' i holds the clamped count, the last index the loop removes.
                 '取得件数が超えた場合
-                If dt.Rows.Count > cnt Then
-                    For c As Integer = i - 1 To cnt Step -1
+                If dt.Rows.Count > i Then
+                    For c As Integer = dt.Rows.Count - 1 To i Step -1
                         dt.Rows.RemoveAt(c)
                     Next
                 End If
