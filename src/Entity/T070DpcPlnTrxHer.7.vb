@@ -328,6 +328,7 @@ Namespace Entity
 
                     sql.AppendLine(" WHERE 1 = 1         ")
                     sql.AppendLine(" AND T070DpcPlnTrxHer_3.kanri_no = " & SqlHelper.GetSqlCharForString(kanno))
+                    sql.AppendLine(" AND T070DpcPlnTrxHer_3.del_kbn = '0' ")
                     Try
                         query = dAccess.CreatePreparedQuery(sql.ToString)
                         query.ExecuteNoQuery()
@@ -399,6 +400,10 @@ Namespace Entity
                 End If
             Catch ex As Exception
                 Throw ex
+            Finally
+                If query IsNot Nothing Then
+                    query.Dispose()
+                End If
             End Try
             Return PayM
         End Function
