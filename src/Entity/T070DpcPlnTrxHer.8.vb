@@ -59,7 +59,7 @@ Namespace Entity
                                     Reti = BizEx.GetDaibikiKbnShitenCyokusetsu(objTransaction.Value, row, dtDaihyo, dtlist, sErrCode, BizCommonEx.GETKIND.BIZ32)
                                 Case "2"
                                     Dim dtKyoten As New DataTable
-                                    Reti = Not BizEx.GetDaibikiKbnZenkoku(objTransaction.Value, row, dtDaihyo, dtlist, dtKyoten, sErrCode, BizCommonEx.GETKIND.BIZ32)
+                                    Reti = BizEx.GetDaibikiKbnZenkoku(objTransaction.Value, row, dtDaihyo, dtlist, dtKyoten, sErrCode, BizCommonEx.GETKIND.BIZ32)
                             End Select
                         Case Else
                             Reti = False
@@ -556,6 +556,9 @@ Namespace Entity
                 strHaiStatus = strStatus.Substring(0, 2).Trim '廃止ステータスコード（節）を取得
                 strHaiStatusMeisai = strStatus.Substring(2, 2).Trim     '廃止ステータスコード（項）を取得
             End If
+
+            '更新する項目が無い場合は何もしない
+            If strHaiStatus = String.Empty Then Exit Sub
 
             'SQLを書いて
             strsql.AppendLine("UPDATE T070DpcPlnTrxHer_3 SET")
