@@ -101,6 +101,7 @@ Public Class T070GrpLinMst
         sqlSb.Append(" *                                                       ")
         sqlSb.Append(" FROM T070GrpLinMst                                      ")
         sqlSb.Append(" WHERE 1=1                                               ")
+        sqlSb.Append(" AND del_kbn = '0'                                       ")
         sqlSb.Append(" AND com_member_id = " & Z01I01V01.Utility.SqlHelper.GetSqlCharForString(Z01I01V01.Configuration.SystemContext.ComMemberID))
         sqlSb.Append(" AND com_pc_id = " & Z01I01V01.Utility.SqlHelper.GetSqlCharForString(Z01I01V01.Configuration.SystemContext.ComPcID))
         sqlSb.Append(" AND login_group_id = " & Z01I01V01.Utility.SqlHelper.GetSqlCharForString(grpID))
