@@ -92,7 +92,10 @@ Namespace Entity
                 Throw ex
 
             Finally
-
+                If pQuery IsNot Nothing Then
+                    pQuery.Close()
+                    pQuery.Dispose()
+                End If
             End Try
 
         End Function
@@ -287,7 +290,10 @@ Namespace Entity
                 Throw ex
 
             Finally
-
+                If pQuery IsNot Nothing Then
+                    pQuery.Close()
+                    pQuery.Dispose()
+                End If
             End Try
 
         End Function
@@ -360,7 +366,10 @@ Namespace Entity
                 Throw ex
 
             Finally
-
+                If pQuery IsNot Nothing Then
+                    pQuery.Close()
+                    pQuery.Dispose()
+                End If
             End Try
 
         End Function
@@ -406,7 +415,10 @@ Namespace Entity
                 Throw ex
 
             Finally
-
+                If pQuery IsNot Nothing Then
+                    pQuery.Close()
+                    pQuery.Dispose()
+                End If
             End Try
 
         End Function
@@ -452,7 +464,10 @@ Namespace Entity
                 Throw ex
 
             Finally
-
+                If pQuery IsNot Nothing Then
+                    pQuery.Close()
+                    pQuery.Dispose()
+                End If
             End Try
 
         End Function
@@ -493,6 +508,11 @@ Namespace Entity
             Catch ex As Exception
                 'エラーをスロー
                 Throw ex
+            Finally
+                If pQuery IsNot Nothing Then
+                    pQuery.Close()
+                    pQuery.Dispose()
+                End If
             End Try
 
             ' False is reached only when the query succeeds with no rows. A failed query throws
