@@ -163,12 +163,13 @@ Namespace Entity
             Dim sql As String = SelectMemberFarDicDataSql(comMemberID, comPcID, LoginUserID, curdate)
             ' クエリの実行
             Using query As PreparedQuery = DataAccess.GetInstance().CreatePreparedQuery(sql)
-                ' Exceptions are logged and swallowed here. Callers get an empty or partly filled
-                ' table instead of an error, so they cannot tell a failure from having no fares.
+                ' Exceptions are logged here and then passed on to the caller, so a failure is
+                ' not mistaken for having no fares.
                 Try
                     query.Fill(dt)
                 Catch ex As Exception
                     Utility.WriteErrLog.i(ex, False)
+                    Throw
                 Finally
                     ' This closes the query inside the Using block, and Using then disposes it.
                     query.Close()
