@@ -385,6 +385,7 @@ Namespace Entity
                 Next
                 ret = True
             Catch ex As Exception
+                Utility.WriteErrLog.i(ex)
                 ret = False
             End Try
             Return ret
