@@ -534,6 +534,10 @@ Namespace Entity
 
             Catch ex As Exception
                 Throw ex
+            Finally
+                If preMain IsNot Nothing Then
+                    preMain.Dispose()
+                End If
             End Try
 
             Return Ret
