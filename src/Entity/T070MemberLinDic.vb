@@ -46,6 +46,7 @@ Namespace Entity
 
                 pQuery = DataAccess.GetInstance.CreatePreparedQuery(sql.ToString)
                 pQuery.Fill(dt)
+                pQuery.Dispose()
 
                 ' Only the first row is returned, and with no ORDER BY the choice among several
                 ' matches is not fixed. When nothing matches, Nothing is returned.
@@ -100,6 +101,7 @@ Namespace Entity
                 Dim resultDT As New DataTable()
                 pQuery = DataAccess.GetInstance.CreatePreparedQuery(sql.ToString)
                 pQuery.Fill(resultDT)
+                pQuery.Dispose()
 
                 DT = resultDT
 
