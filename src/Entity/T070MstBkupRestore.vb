@@ -118,6 +118,8 @@ Namespace Entity
             sql.AppendLine(" ,koshin_ymd = " & Utility.SqlHelper.ConvertSqlDate())
             sql.AppendLine(" ,koshin_login_group_id = " & Utility.SqlHelper.GetSqlCharForString(Configuration.SystemContext.LoginGroupID))
             sql.AppendLine(" ,kosin_login_user_id = " & Utility.SqlHelper.GetSqlCharForString(Configuration.SystemContext.LoginUserID))
+            sql.AppendLine(" WHERE com_member_id = " & Utility.SqlHelper.GetSqlCharForString(Configuration.SystemContext.ComMemberID))
+            sql.AppendLine(" AND com_pc_id = " & Utility.SqlHelper.GetSqlCharForString(Configuration.SystemContext.ComPcID))
             Try
                 pQuery = DataAccess.GetInstance().CreatePreparedQuery(sql.ToString())
                 pQuery.ExecuteNoQuery()
