@@ -125,6 +125,8 @@ Namespace Entity
                     'Insert実行
                     Query = dAccess.CreatePreparedQuery(sb.ToString)
                     Query.ExecuteNoQuery()
+                    Query.Dispose()
+                    Query = Nothing
 
                 Next
 
