@@ -155,6 +155,8 @@ Public Class T070MstConvrnDlvCla
 
                 q = dAccess.CreatePreparedQuery(sql.ToString)
                 q.ExecuteNoQuery()
+                q.Dispose()
+                q = Nothing
 
             Next
             ' Failures are rethrown rather than reported through the return value, so a normal
