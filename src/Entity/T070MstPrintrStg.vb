@@ -294,6 +294,8 @@ Public Class T070MstPrintrStg
                 dq = dAccess.CreatePreparedQuery(sql.ToString)
 
                 dq.ExecuteNoQuery()
+                dq.Dispose()
+                dq = Nothing
             Next
 
             DeleteData = True
@@ -419,6 +421,8 @@ Public Class T070MstPrintrStg
                 dq = dAccess.CreatePreparedQuery(sql.ToString)
 
                 dq.ExecuteNoQuery()
+                dq.Dispose()
+                dq = Nothing
             Next
 
             InsertData = True
