@@ -80,6 +80,8 @@ Public Class T070MstStgAuxInpOupBDw
                 'クエリーを実行
                 q = dAccess.CreatePreparedQuery(sql.ToString)
                 q.ExecuteNoQuery()
+                q.Dispose()
+                q = Nothing
 
             Next
 
