@@ -521,6 +521,8 @@ Namespace Entity
                     ' commit together rests on how the caller uses it.
                     prepared_query = dAccess.CreatePreparedQuery(sql.ToString)
                     prepared_query.ExecuteNoQuery()
+                    prepared_query.Dispose()
+                    prepared_query = Nothing
                 Next
 
                 ' False is never returned, because any error is rethrown.
