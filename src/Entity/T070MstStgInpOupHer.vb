@@ -284,6 +284,8 @@ Namespace Entity
 
                     query = dAccess.CreatePreparedQuery(sqlTxt.ToString())
                     query.ExecuteNoQuery()
+                    query.Dispose()
+                    query = Nothing
                 Next
                 result = True
             Catch ex As Exception
@@ -436,14 +438,18 @@ Namespace Entity
             'order by
             sqlTxt.AppendLine("	ORDER BY TMD.ORDER_NO ")
 
+            Dim preQuery As PreparedQuery = Nothing
             Try
                 'SQL実行オブジェクト生成
-                Dim preQuery As PreparedQuery = Nothing
                 preQuery = query.CreatePreparedQuery(sqlTxt.ToString())
                 preQuery.Fill(dtDetSet)
             Catch ex As Exception
                 Throw ex
 
+            Finally
+                If preQuery IsNot Nothing Then
+                    preQuery.Dispose()
+                End If
             End Try
             Return dtDetSet
 
