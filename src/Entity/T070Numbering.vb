@@ -75,6 +75,8 @@ Namespace Entity
                 sqlTxt.AppendLine(" AND kanri_cd = " & SqlHelper.GetSqlCharForString(kanri_cd))
 
                 ''SQL実行オブジェクト生成
+                query.Dispose()
+                query = Nothing
                 query = dAccess.CreatePreparedQuery(sqlTxt.ToString())
                 query.ExecuteNoQuery()
 
