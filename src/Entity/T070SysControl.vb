@@ -108,8 +108,7 @@ Public Class T070SysControl
         '主キー' 
         tsSQL.Append(" AND com_member_id = " & SqlHelper.GetSqlCharForString(SystemContext.ComMemberID))
         tsSQL.Append(" AND com_pc_id= " & SqlHelper.GetSqlCharForString(SystemContext.ComPcID))
-        ' login_group_id is not part of this filter, so a user with records in several groups gets
-        ' field18 from whichever row the query yields first.
+        tsSQL.Append(" AND login_group_id= " & SqlHelper.GetSqlCharForString(SystemContext.LoginGroupID))
         tsSQL.Append(" AND login_user_id= " & SqlHelper.GetSqlCharForString(SystemContext.LoginUserID))
 
         '------------------------------------------------------------
