@@ -113,6 +113,7 @@ Public Class T070WrkToggleState
                 obj_Query.ExecuteNoQuery()
             Catch ex As Exception
                 Obj_DataAccess.Rollback()
+                Throw
             Finally
                 obj_Query.Dispose()
 
