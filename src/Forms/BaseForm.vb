@@ -496,9 +496,9 @@ Namespace Forms
                             group.Tag = propery
                             m_GroupHash.Add(group.Name, group)
                             pnlFnc.Controls.Add(group)
-                            ' Recomputed each time a new group is created. Layer 0 gives (34 + 0 +
-                            ' 1) * 66 = 2310.
-                            pnlFnc.Height = (GROUP_TOP + DBHelper.GetInt(row.Item("button_panel_layer")) + 1) * (GROUP_HEIGHT + BUTTON_PADDING)
+                            ' Recomputed each time a new group is created. Layer 0 gives 34 + (0 +
+                            ' 1) * 66 = 100.
+                            pnlFnc.Height = GROUP_TOP + (DBHelper.GetInt(row.Item("button_panel_layer")) + 1) * (GROUP_HEIGHT + BUTTON_PADDING)
                         End If
                         group.Text = Utility.Core.ReplaceNullValueAsString(row.Item("button_panel_nm"), String.Empty)
 
@@ -664,12 +664,12 @@ Namespace Forms
                     button = GetButton(str)
                     button.Text = replace
                     menu = GetMenuButton(str)
-                    menu.Text = replace
+                    If menu IsNot Nothing Then menu.Text = replace
                 Else
                     button = GetButton(replace)
                     button.Text = str
                     menu = GetMenuButton(replace)
-                    menu.Text = str
+                    If menu IsNot Nothing Then menu.Text = str
                 End If
             Next
         End Sub
