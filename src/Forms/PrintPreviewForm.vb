@@ -40,16 +40,17 @@ Public Class PrintPreviewForm
 
         ' A new form is made on each call, and passing Nothing as report throws when its Document
         ' is read.
-        Dim obj As New PrintPreviewForm
+        Using obj As New PrintPreviewForm
 
-        ' 帳票をセット
-        obj.ReportView.Document = report.Document
+            ' 帳票をセット
+            obj.ReportView.Document = report.Document
 
-        ' プレビューフォームのタイトル設定
-        obj.Text = title
+            ' プレビューフォームのタイトル設定
+            obj.Text = title
 
-        ' Modal, so this returns only after the preview window closes.
-        Return obj.ShowDialog
+            ' Modal, so this returns only after the preview window closes.
+            Return obj.ShowDialog
+        End Using
 
     End Function
 
