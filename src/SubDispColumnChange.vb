@@ -77,9 +77,10 @@ Public Class SubDispColumnChange
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         Catch ex As Exception
-            ' The delete and every insert are undone together; the dialog stays open and nothing
-            ' is shown to the user.
+            ' The delete and every insert are undone together; the dialog stays open and the
+            ' error message is shown to the user.
             accessor.Rollback()
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
