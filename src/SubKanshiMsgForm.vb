@@ -9,6 +9,8 @@ Public Class SubKanshiMsgForm
     ' デリゲート定義
     Private Delegate Sub FormCloseDelegete()
     Shared _frm As SubKanshiMsgForm = Nothing
+    Shared _frmLock As New Object()
+    Shared _frmCreated As New AutoResetEvent(False)
     Shared _KanshiMessage As String = String.Empty
     Shared _iDataCount As Integer = 0
     Shared _NowTime As DateTime
@@ -78,16 +80,18 @@ Public Class SubKanshiMsgForm
     ''' <remarks></remarks>
     Public Shared Sub OpenForm(ByVal argNowTime As DateTime, ByVal argDataCount As Integer)
 
-        If _frm Is Nothing = False Then
-            TheradCloseForm()
-        End If
+        SyncLock _frmLock
+            If _frm Is Nothing = False Then
+                TheradCloseForm()
+            End If
 
-        ' Sound plays only for a new arrival; RefreshForm clears this flag before reopening, so a
-        ' redisplay stays silent.
-        _Sound = True
-        _NowTime = argNowTime
-        _iDataCount = argDataCount
-        Call TheradOpenForm()
+            ' Sound plays only for a new arrival; RefreshForm clears this flag before reopening, so a
+            ' redisplay stays silent.
+            _Sound = True
+            _NowTime = argNowTime
+            _iDataCount = argDataCount
+            Call TheradOpenForm()
+        End SyncLock
 
     End Sub
 
@@ -96,14 +100,16 @@ Public Class SubKanshiMsgForm
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub RefreshForm()
-        If _frm Is Nothing = False Then
-            ' The constructor reads the shared _iDataCount, so it must be restored before the new
-            ' form is created.
-            _iDataCount = _frm.iDataCount
-            TheradCloseForm()
-            _Sound = False
-            Call TheradOpenForm()
-        End If
+        SyncLock _frmLock
+            If _frm Is Nothing = False Then
+                ' The constructor reads the shared _iDataCount, so it must be restored before the new
+                ' form is created.
+                _iDataCount = _frm.iDataCount
+                TheradCloseForm()
+                _Sound = False
+                Call TheradOpenForm()
+            End If
+        End SyncLock
     End Sub
 
     Private Shared Sub TheradOpenForm()
@@ -114,6 +120,8 @@ Public Class SubKanshiMsgForm
         ' Windows Forms dialogs need an STA thread.
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
+        ' Wait until the new thread has set _frm.
+        _frmCreated.WaitOne()
     End Sub
 
     ''' <summary>
@@ -205,13 +213,18 @@ Public Class SubKanshiMsgForm
 
         Dim result As DialogResult
 
-        _frm = New SubKanshiMsgForm
+        Dim frm As SubKanshiMsgForm = Nothing
+        Try
+            frm = New SubKanshiMsgForm
+            _frm = frm
+        Finally
+            _frmCreated.Set()
+        End Try
         ' Blocks this thread until the dialog closes; the thread then ends.
-        result = _frm.ShowDialog
-        ' _frm is cleared only on OK; any other close leaves the instance in _frm.
-        If result = Windows.Forms.DialogResult.OK Then
-            _frm = Nothing
-        End If
+        result = frm.ShowDialog
+        ' _frm is cleared on any close, unless a newer instance has already replaced it. No lock is
+        ' taken here: OpenForm may hold it while it waits for this thread to close the form.
+        Interlocked.CompareExchange(_frm, Nothing, frm)
 
     End Sub
 
