@@ -187,7 +187,7 @@ Public Class SubTodokesakiForm
 
     Private Sub frgGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frgGrid.MouseDoubleClick
         '見出しダブルクリックはデータ選択行なし）
-        If frgGrid.HitTest(e.X, e.Y).Row = 0 Then
+        If frgGrid.HitTest(e.X, e.Y).Row < 1 Then
             Exit Sub
         End If
 
