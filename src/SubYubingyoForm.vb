@@ -333,13 +333,14 @@ Public Class SubYubingyoForm
             retData = GetPostRow(dr)
         ElseIf search Then
             'データがない 又は 複数の場合
-            Dim dialog As SubYubingyoForm = New SubYubingyoForm(shitenName)
-            Dim ret As DialogResult = dialog.ShowDialog()
-            If ret = Windows.Forms.DialogResult.OK Then
-                retData = dialog.JISData
-            End If
-            ' retData keeps the caller's incoming officedata unless the dialog returned OK.
-            result = Windows.Forms.DialogResult.OK
+            Using dialog As SubYubingyoForm = New SubYubingyoForm(shitenName)
+                Dim ret As DialogResult = dialog.ShowDialog()
+                If ret = Windows.Forms.DialogResult.OK Then
+                    retData = dialog.JISData
+                End If
+                ' retData keeps the caller's incoming officedata unless the dialog returned OK.
+                result = ret
+            End Using
         Else
             ' officedata is returned unchanged.
             result = Windows.Forms.DialogResult.Cancel
