@@ -27,9 +27,9 @@ Namespace Utility
         ''' デフォルトコンストラクタ
         ''' </summary>
         ''' <remarks>文字列をstringEmptyで初期化します<br />
-        ''' Default Encodingにて変換します。</remarks>
+        ''' Unicode (UTF-16) Encodingにて変換します。</remarks>
         Public Sub New()
-            Me.New(String.Empty, System.Text.Encoding.Default)
+            Me.New(String.Empty, System.Text.Encoding.Unicode)
         End Sub
 
         ''' <summary>
