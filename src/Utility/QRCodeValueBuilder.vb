@@ -140,10 +140,11 @@ Public Class QRCodeValueBuilder
             strCom_pc_id = IIf(strCom_pc_id.Equals(String.Empty), SystemContext.ComPcID, strCom_pc_id).ToString()
             strLogin_user_id = IIf(strLogin_user_id.Equals(String.Empty), SystemContext.LoginUserID, strLogin_user_id).ToString()
             dTbl2 = Entity.T070MemberFarPdtDic.SelectQRCodeValue(strCom_member_id, strCom_pc_id, strLogin_user_id, label_print_shohin_cd)
-            ' If this query returns no rows, Rows(0) throws IndexOutOfRangeException instead of
-            ' producing an empty result.
-            dRow("CrdRIeYmd") = SqlHelperExtension.GetValue(Of String)(dTbl2.Rows(0), "CrdRIeYmd")
-            dTbl.Rows.Add(dRow)
+            ' If this query returns no rows, no row is added and the result is empty.
+            If dTbl2.Rows.Count > 0 Then
+                dRow("CrdRIeYmd") = SqlHelperExtension.GetValue(Of String)(dTbl2.Rows(0), "CrdRIeYmd")
+                dTbl.Rows.Add(dRow)
+            End If
         Else
             Dim strCom_member_id As String = values("com_member_id").ToString()
             Dim strCom_pc_id As String = values("com_pc_id").ToString()
@@ -247,8 +248,10 @@ Public Class QRCodeValueBuilder
             strCom_pc_id = IIf(strCom_pc_id.Equals(String.Empty), SystemContext.ComPcID, strCom_pc_id).ToString()
             strLogin_user_id = IIf(strLogin_user_id.Equals(String.Empty), SystemContext.LoginUserID, strLogin_user_id).ToString()
             dTbl2 = Entity.T070MemberFarPdtDic.SelectQRCodeValue(strCom_member_id, strCom_pc_id, strLogin_user_id, label_print_shohin_cd)
-            dRow("CrdRIeYmd") = SqlHelperExtension.GetValue(Of String)(dTbl2.Rows(0), "CrdRIeYmd")
-            dTbl.Rows.Add(dRow)
+            If dTbl2.Rows.Count > 0 Then
+                dRow("CrdRIeYmd") = SqlHelperExtension.GetValue(Of String)(dTbl2.Rows(0), "CrdRIeYmd")
+                dTbl.Rows.Add(dRow)
+            End If
         Else
             Dim strCom_member_id As String = values("com_member_id").ToString()
             Dim strCom_pc_id As String = values("com_pc_id").ToString()
