@@ -468,10 +468,13 @@ Public Class SqlHelper
         End If
 
         sqlQuery = DataAccess.GetInstance().CreatePreparedQuery(sbSql.ToString())
-        sqlQuery.Fill(ds)
-        If sqlQuery IsNot Nothing Then
-            sqlQuery.Dispose()
-        End If
+        Try
+            sqlQuery.Fill(ds)
+        Finally
+            If sqlQuery IsNot Nothing Then
+                sqlQuery.Dispose()
+            End If
+        End Try
 
         '実行結果
         If ds.Rows.Count > 0 Then
@@ -506,10 +509,13 @@ Public Class SqlHelper
         End If
 
         sqlQuery = DataAccess.GetInstance().CreatePreparedQuery(sbSql.ToString())
-        sqlQuery.Fill(ds)
-        If sqlQuery IsNot Nothing Then
-            sqlQuery.Dispose()
-        End If
+        Try
+            sqlQuery.Fill(ds)
+        Finally
+            If sqlQuery IsNot Nothing Then
+                sqlQuery.Dispose()
+            End If
+        End Try
 
         '実行結果
         If ds.Rows.Count > 0 Then
@@ -542,10 +548,13 @@ Public Class SqlHelper
         End If
 
         sqlQuery = DataAccess.GetInstance().CreatePreparedQuery(sbSql.ToString())
-        sqlQuery.Fill(ds)
-        If sqlQuery IsNot Nothing Then
-            sqlQuery.Dispose()
-        End If
+        Try
+            sqlQuery.Fill(ds)
+        Finally
+            If sqlQuery IsNot Nothing Then
+                sqlQuery.Dispose()
+            End If
+        End Try
 
         '実行結果
         If ds.Rows.Count > 0 Then
@@ -581,10 +590,13 @@ Public Class SqlHelper
         End If
 
         sqlQuery = DataAccess.GetInstance().CreatePreparedQuery(sbSql.ToString())
-        sqlQuery.Fill(ds)
-        If sqlQuery IsNot Nothing Then
-            sqlQuery.Dispose()
-        End If
+        Try
+            sqlQuery.Fill(ds)
+        Finally
+            If sqlQuery IsNot Nothing Then
+                sqlQuery.Dispose()
+            End If
+        End Try
 
         '実行結果
         If ds.Rows.Count > 0 Then
