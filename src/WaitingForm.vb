@@ -53,6 +53,11 @@ Public Class WaitingForm
 
     Public Sub CancelAction()
 
+        If Me.InvokeRequired Then
+            Me.Invoke(New Windows.Forms.MethodInvoker(AddressOf CancelAction))
+            Return
+        End If
+
         Timer1.Enabled = False
 
         ' When called from StartProcess this aborts the worker itself, so DialogResult has to be
