@@ -14,7 +14,7 @@ Public Class ZipUtility
         End If
 
         'zipファイルに追加するファイルを列挙
-        Dim files As String() = System.IO.Directory.GetFiles(folderPath)
+        Dim files As String() = If(String.IsNullOrEmpty(fileFilter), System.IO.Directory.GetFiles(folderPath), System.IO.Directory.GetFiles(folderPath, fileFilter))
         For Each file As String In files
             zipFile.Entries.Add(file)
         Next
@@ -36,7 +36,7 @@ Public Class ZipUtility
         Dim c1Zip As New C1ZipFile
 
         c1Zip.Create(ZipedFile)
-        c1Zip.CompressionLevel = CompressionLevelEnum.NoCompression
+        c1Zip.CompressionLevel = CType(CompressionLevel, CompressionLevelEnum)
         c1Zip.Password = password
 
         ' UNICODE用Streamを作る
@@ -81,14 +81,15 @@ Public Class ZipUtility
 
         Dim outputStream As New MemoryStream
 
-        ' Only the first entry is read. An empty archive fails here.
-        Dim fname As String = c1Zip.Entries.Item(0).FileName
-        Dim c1Ent As C1ZipEntry = c1Zip.Entries.Item(fname)
         ' A VB array bound is the upper index, so this buffer holds 1001 bytes.
         Dim buff(1000) As Byte
 
-        Dim xls01Stream As Stream = c1Ent.OpenReader()
+        Dim xls01Stream As Stream = Nothing
         Try
+            ' Only the first entry is read. An empty archive fails here.
+            Dim fname As String = c1Zip.Entries.Item(0).FileName
+            Dim c1Ent As C1ZipEntry = c1Zip.Entries.Item(fname)
+            xls01Stream = c1Ent.OpenReader()
 
             If Not xls01Stream Is Nothing Then
                 Do
@@ -109,8 +110,10 @@ Public Class ZipUtility
             Throw ex
         Finally
             c1Zip.Close()
-            xls01Stream.Dispose()
-            xls01Stream.Close()
+            If Not xls01Stream Is Nothing Then
+                xls01Stream.Dispose()
+                xls01Stream.Close()
+            End If
         End Try
 
         ' The caller owns the returned stream and must dispose of it.
