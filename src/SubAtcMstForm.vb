@@ -107,8 +107,8 @@ Public Class SubAtcMstForm
     End Function
 
     Private Sub frgGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frgGrid.MouseDoubleClick
-        ' A double-click on the header row is ignored.
-        If frgGrid.HitTest(e.X, e.Y).Row = 0 Then Exit Sub
+        ' A double-click on the header row, or below the last row, is ignored.
+        If frgGrid.HitTest(e.X, e.Y).Row < 1 Then Exit Sub
         If frgGrid.RowSel <= 0 Then Exit Sub
 
         Dim dr As DataRow = DirectCast(frgGrid.Rows(frgGrid.RowSel).DataSource, DataRowView).Row

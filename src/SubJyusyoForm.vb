@@ -443,8 +443,8 @@ Public Class SubJyusyoForm
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub frgGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frgGrid.MouseDoubleClick
-        ' Double-clicks on the header row are ignored here.
-        If (Me.frgGrid.HitTest(e.X, e.Y).Row = 0) Then
+        ' Double-clicks on the header row, or below the last row, are ignored here.
+        If (Me.frgGrid.HitTest(e.X, e.Y).Row < 1) Then
             Exit Sub
         End If
         If (Me.frgGrid.RowSel <= 0) Then

@@ -322,9 +322,9 @@ Partial Public Class SubJyusyoForm2
         Dim drp As DataRowView
         Dim dr As DataRow
 
-        ' A double-click on the header must not pick a row, even while RowSel still points at an
-        ' earlier data row.
-        If Me.frgGrid.HitTest(e.X, e.Y).Row = 0 Then
+        ' A double-click on the header or below the last row must not pick a row, even while
+        ' RowSel still points at an earlier data row.
+        If Me.frgGrid.HitTest(e.X, e.Y).Row < 1 Then
             Return
         End If
 

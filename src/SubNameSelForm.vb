@@ -86,8 +86,9 @@ Public Class SubNameSelForm
     End Sub
 
     Private Sub frgGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frgGrid.MouseDoubleClick
-        ' Double-clicks on the header row, or with no data row selected, are ignored.
-        If Me.frgGrid.HitTest(e.X, e.Y).Row = 0 OrElse Me.frgGrid.RowSel <= 0 Then Exit Sub
+        ' Double-clicks on the header row, below the last row, or with no data row selected, are
+        ' ignored.
+        If Me.frgGrid.HitTest(e.X, e.Y).Row < 1 OrElse Me.frgGrid.RowSel <= 0 Then Exit Sub
 
         Dim row As DataRow = DirectCast(Me.frgGrid.Rows(Me.frgGrid.RowSel).DataSource, DataRowView).Row
 

@@ -159,7 +159,7 @@ Public Class SubPdtMstForm
 
     Private Sub frgGrid_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frgGrid.MouseDoubleClick
         'タイトル行はチェックしない
-        If Me.frgGrid.HitTest(e.X, e.Y).Row = 0 Then
+        If Me.frgGrid.HitTest(e.X, e.Y).Row < 1 Then
             Exit Sub
         End If
 

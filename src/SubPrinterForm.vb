@@ -77,8 +77,9 @@ Public Class SubPrinterForm
     ''' <param name="e">The <see cref="MouseEventArgs" /> instance containing the event data.</param>
     ''' <remarks></remarks>
     Private Sub frgGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frgGrid.MouseDoubleClick
-        ' Row 0 is the header row, so double-clicking a column heading must not count as a choice.
-        If Me.frgGrid.HitTest(e.X, e.Y).Row = 0 Then
+        ' Row 0 is the header row and -1 lies below the last row, so a double-click there must not
+        ' count as a choice.
+        If Me.frgGrid.HitTest(e.X, e.Y).Row < 1 Then
             Return
         End If
 
