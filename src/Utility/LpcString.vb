@@ -15,7 +15,7 @@ Namespace Utility
         ''' Default用変換配列
         ''' </summary>
         ''' <remarks></remarks>
-        Private Shared _DefaultEncoding As System.Text.Encoding = System.Text.Encoding.Default
+        Private Shared _DefaultEncoding As System.Text.Encoding = System.Text.Encoding.Unicode
 
         ''' <summary>
         ''' デフォルトコンストラクタ
