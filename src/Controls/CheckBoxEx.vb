@@ -47,7 +47,7 @@ Namespace Controls
                 Return Me.Checked
             End Get
             Set(ByVal Value As Object)
-                If Value.ToString = "" Then
+                If Value Is Nothing OrElse Value.ToString = "" Then
                     Value = False
                 End If
                 Me.Checked = CType(Value, Boolean)

@@ -67,7 +67,7 @@ Namespace Controls
                 Return Nothing
             End Get
             Set(ByVal Value As Object)
-                If Value = Nothing Then
+                If Value Is Nothing OrElse Value.Equals(String.Empty) Then
 
                     Me.DataSource = Nothing
                 End If
