@@ -29,13 +29,14 @@ Public Class DialogTests2
         Return DirectCast(GetType(SubKanshiMsgForm).GetField("_frm", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), SubKanshiMsgForm)
     End Function
 
-    ''' <summary>Waits for the popup that its own thread shows; returns it and its message.</summary>
+    ''' <summary>Waits for the popup that its own thread shows and loads; returns it and its message.</summary>
     Private Shared Function WaitPopup(ByVal other As SubKanshiMsgForm, ByRef text As String) As SubKanshiMsgForm
         For i As Integer = 1 To 400
             Dim f As SubKanshiMsgForm = Popup()
             If f IsNot Nothing AndAlso f IsNot other AndAlso f.IsHandleCreated AndAlso f.Visible Then
                 text = CStr(f.Invoke(New Func(Of String)(Function() Ctl(Of Control)(f, "lblKanshiMessage").Text)))
-                Return f
+                ' Until Load has run, the label holds the designer's placeholder.
+                If Not text.StartsWith("yyyy") Then Return f
             End If
             Thread.Sleep(25)
         Next
@@ -66,6 +67,16 @@ Public Class DialogTests2
         Next
         Assert.Null(Popup())
         Assert.Equal(DialogResult.OK, third.DialogResult)
+
+        ' Closed with the title-bar box instead of OK: the popup is gone too.
+        SubKanshiMsgForm.OpenForm(#12/14/2026 11:00:00 AM#, 1)
+        Dim fourth = WaitPopup(third, text)
+        fourth.Invoke(New Action(AddressOf fourth.Close))
+        For i As Integer = 1 To 200
+            If Popup() Is Nothing Then Exit For
+            Thread.Sleep(25)
+        Next
+        Assert.Null(Popup())
     End Sub
 
 #End Region

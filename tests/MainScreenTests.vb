@@ -72,6 +72,8 @@ Public Class MainScreenTests
         Assert.NotNull(search.Image)
         Assert.Null(Find(Of FunctionButton)(f, "削除").Image)
         Assert.Equal("検索", search.Parent.Text)
+        ' One layer of groups: the panel holds the labels above it and one row of groups.
+        Assert.Equal(34 + 66, Find(Of Panel)(f, "pnlFnc").Height)
         Click(search)
         Assert.Equal({"DoSearch"}, f.Calls)
         Assert.Equal("会員ID：" & TestDb.MemberId, Find(Of Label)(f, "lblMemberID").Text)

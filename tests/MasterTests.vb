@@ -50,8 +50,11 @@ Public Class MasterTests
         Dim found As DataTable = T070CliMst.GetKokyakuList("Yama", "", "", "", "", "1", "", "", "", "2", True)
         Assert.Equal({"Yamada"}, TestDb.Column(found, "kokyaku_nm"))
 
-        T070CliMst.UpdateData(access, Customer("Suzuki", "K1"), "K1", count, ok, ng)
+        Dim suzuki As DataRow = Customer("Suzuki", "K1")
+        suzuki("todoke_kokyaku_tel") = "0312345678"
+        T070CliMst.UpdateData(access, suzuki, "K1", count, ok, ng)
         Assert.Equal({"Suzuki"}, TestDb.Column(T070CliMst.GetKokyakuList("", "", "", "", "", "", "", "", "", "2", True), "kokyaku_nm"))
+        Assert.Equal({"Suzuki"}, TestDb.Column(T070CliMst.GetKokyakuDataByTel("0312345678", "0", Nothing), "kokyaku1_nm"))
 
         TestDb.Exec("UPDATE T070CliMst SET del_kbn = '1' WHERE com_member_id = 'E2MASTER'")
         Assert.Equal(0, T070CliMst.GetKokyakuList("", "", "", "", "", "", "", "", "", "2", True).Rows.Count)

@@ -60,11 +60,14 @@ Public Class SettingsTableTests
         Assert.NotNull(T070SysControl.FindByPrimaryKey())
 
         T070MstBkupRestore.InsertData(New Hashtable From {{"startup_backup_kbn", "1"}, {"exit_backup_kbn", "0"}, {"backup_path", "C:\bk"}, {"hoji_date", 7}})
+        TestDb.Exec("INSERT INTO T070MstBkupRestore (com_member_id, com_pc_id, hoji_date) VALUES ('E2SETTNG', 'E2Q', 3)")
         T070MstBkupRestore.UpdateData(New Hashtable From {{"hoji_date", 9}}, True)
         Dim bk As DataRow = T070MstBkupRestore.FindByPrimaryKey()
         Assert.Equal("C:\bk", bk("backup_path"))
         Assert.Equal(9L, CLng(bk("hoji_date")))
         Assert.False(IsDBNull(bk("last_backup_ymd")))
+        ' Another PC's settings are left as they were.
+        Assert.Equal(3L, CLng(TestDb.Query("SELECT hoji_date FROM T070MstBkupRestore WHERE com_pc_id = 'E2Q'").Rows(0)(0)))
 
         TestDb.Exec("INSERT INTO T070VerInf VALUES ('E2SETTNG', 'E2P', '01', 'T1', 'table', '1', '1', NULL)")
         Dim access = Connection.ConnectionUtility.GetDataAccessAlone()

@@ -62,6 +62,10 @@ Public Class StartupTests
         SystemContext.ComMemberID = "MSTART"
         Assert.Equal("現会員", SystemContext.MemberDic.com_member_nm)
         Assert.Equal("現PC", SystemContext.MemberDic.com_pc_nm)
+        ' A PC with no row leaves nothing of the previous member behind.
+        SystemContext.ComPcID = "P09"
+        Assert.Equal(String.Empty, SystemContext.MemberDic.com_member_nm)
+        SystemContext.ComPcID = "P01"
         SystemContext.ComMemberID = String.Empty
         Assert.Equal(String.Empty, SystemContext.MemberDic.com_member_nm)
         TestDb.Exec("DELETE FROM T070MemberDic WHERE com_member_id = 'MSTART'")
