@@ -7,7 +7,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
-''' J28 customer barcode value, J29 QR and payment codes, J30 office names, J31 address JIS lookups.
+''' Customer barcode value, QR and payment codes, office names, address JIS lookups.
 ''' Postal codes 996xxxx, offices ACT/*, member ADR00001 and code-list rows AC* are this class's own.
 ''' </summary>
 Public Class AddressCodeTests
@@ -61,7 +61,7 @@ Public Class AddressCodeTests
         Return CustomerBarcodeBuilder.CreateCustomerBarcodeValue(values)
     End Function
 
-#Region "J28 customer barcode value"
+#Region "Customer barcode value"
 
     <Fact>
     Public Sub CustomerBarcode_ZipAndAddressGiveZipAndHouseNumber()
@@ -120,7 +120,7 @@ Public Class AddressCodeTests
 
 #End Region
 
-#Region "J29 QR and payment codes"
+#Region "QR and payment codes"
 
     Private Shared Sub StoreMemberProduct(ByVal product As String)
         TestDb.Exec("INSERT INTO T070MemberFarPdtDic (com_member_id, com_pc_id, far_mot_cd, kamotsu_sho_cd, apl_stt_ymd, apl_tmt_ymd, ent_cod, bes_cod, dep001_cod, dep002_cod, LblPrtMemberPytMtdCod) VALUES ('" & Member & "', 'P01', 'F1', '" & product & "', 19900101, 99991231, 'E1234', 'B567', '001', '002', '1')")
@@ -228,7 +228,7 @@ Public Class AddressCodeTests
 
 #End Region
 
-#Region "J30 office names"
+#Region "Office names"
 
     <Fact>
     Public Sub HaitatsutenName_FromSortNumberOffice()
@@ -251,7 +251,7 @@ Public Class AddressCodeTests
 
 #End Region
 
-#Region "J31 address JIS lookups"
+#Region "Address JIS lookups"
 
     <Fact>
     Public Sub SearchJisBridge_AddressGivesJisCodeAndZip()

@@ -8,7 +8,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
 ''' <summary>
-''' J32-J36: cash-on-delivery category, tracking numbers, database backup, support bundle and settings,
+''' Cash-on-delivery category, tracking numbers, database backup, support bundle and settings,
 ''' phone-directory lookup. Rows use keys starting with BZ.
 ''' </summary>
 Public Class BusinessTests
@@ -17,7 +17,7 @@ Public Class BusinessTests
         TestDb.Init()
     End Sub
 
-#Region "J32 cash-on-delivery category"
+#Region "Cash-on-delivery category"
 
     ' Two members on fare F1 with product BZ001 billed through customer BZE1/BZB1: BZM00001 has
     ' consolidated cash on delivery (FarClcPbyFlg 1, matome_use 1), BZM00002 has not. The product rows
@@ -119,7 +119,7 @@ Public Class BusinessTests
 
 #End Region
 
-#Region "J33 tracking numbers"
+#Region "Tracking numbers"
 
     ' The connection string the caller passes: the test database file and its catalog name.
     Private Function ConnStr() As String
@@ -171,7 +171,7 @@ Public Class BusinessTests
 
 #End Region
 
-#Region "J34 database backup"
+#Region "Database backup"
 
     <Fact>
     Public Sub BackUpDatabase_ZipsACopyOfTheDatabaseAndRecordsTheDate()
@@ -235,7 +235,7 @@ Public Class BusinessTests
 
 #End Region
 
-#Region "J35 support bundle and settings"
+#Region "Support bundle and settings"
 
     <Fact>
     Public Sub OutputSysInfoAndOutputLog_ZipTheInfoLogsAndSettingsBehindThePassword()
@@ -315,7 +315,7 @@ Public Class BusinessTests
 
 #End Region
 
-#Region "J36 phone-directory lookup"
+#Region "Phone-directory lookup"
 
     <Fact>
     Public Sub TELCDCALL_WithoutTheDirectoryDll_LogsAndReturns1()

@@ -4,7 +4,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 
 ''' <summary>
-''' J21-J24 and J26: the input controls placed on a form, keys sent through their own key handling.
+''' The input controls placed on a form, keys sent through their own key handling.
 ''' </summary>
 Public Class ControlTests
 
@@ -30,7 +30,7 @@ Public Class ControlTests
         Return ctl.PreProcessMessage(msg)
     End Function
 
-    ' ---- J21 text entry ----
+    ' ---- Text entry ----
 
     <Fact>
     Public Sub J21_EditText_KeepsAllowedKindsUpToByteLimit()
@@ -69,7 +69,7 @@ Public Class ControlTests
         End Using
     End Sub
 
-    ' ---- J22 numeric entry ----
+    ' ---- Numeric entry ----
 
     <Fact>
     Public Sub J22_EditNumber_TypesWithinDecimalsAndRange_FormatsOnLeave()
@@ -109,7 +109,7 @@ Public Class ControlTests
         End Using
     End Sub
 
-    ' ---- J23 date entry ----
+    ' ---- Date entry ----
 
     <Fact>
     Public Sub J23_EditDate_TypedDigitsGetSlashesOnValidating()
@@ -182,7 +182,7 @@ Public Class ControlTests
         End Using
     End Sub
 
-    ' ---- J24 drop-down and choice controls ----
+    ' ---- Drop-down and choice controls ----
 
     <Fact>
     Public Sub J24_DropDown_SetItemsListsCodeMasterRows()
@@ -263,7 +263,7 @@ Public Class ControlTests
         End Using
     End Sub
 
-    ' ---- J26 template and toggle controls ----
+    ' ---- Template and toggle controls ----
 
     <Fact>
     Public Sub J26_TemplateLabelEx_LocksAndClearsItsControls()

@@ -5,7 +5,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
 ''' <summary>
-''' The busy dialog, the report preview and the search dialogs (J6, J7, J9-J20), each opened through its own
+''' The busy dialog, the report preview and the search dialogs, each opened through its own
 ''' constructor and ShowDialog/showSubDialog, driven from a timer inside its modal loop as a user would.
 ''' </summary>
 Public Class DialogTests
@@ -25,7 +25,7 @@ Public Class DialogTests
                     "DELETE FROM T070SigStgMst WHERE SYS_CODE_ID = '55' AND CODE_NO = 'D1'")
     End Sub
 
-#Region "J6 WaitingForm, J7 PrintPreviewForm"
+#Region "WaitingForm, PrintPreviewForm"
 
     ''' <summary>A screen whose work runs behind the busy dialog.</summary>
     Private Class Owner
@@ -79,7 +79,7 @@ Public Class DialogTests
 
 #End Region
 
-#Region "J9 SubAtcMstForm"
+#Region "SubAtcMstForm"
 
     Private Shared Sub AtcRows()
         TestDb.Exec("DELETE FROM T070AtcMst WHERE kiji_cd LIKE 'DLG%'",
@@ -120,7 +120,7 @@ Public Class DialogTests
 
 #End Region
 
-#Region "J10 SubCliMstForm"
+#Region "SubCliMstForm"
 
     <Fact>
     Public Sub SubCliMstForm_RecipientSearchListsMatchesUnderItsCaptionAndSelectReturnsTheCustomer()
@@ -155,7 +155,7 @@ Public Class DialogTests
 
 #End Region
 
-#Region "J11 SubDateForm, J12 SubDispColumnChange"
+#Region "SubDateForm, SubDispColumnChange"
 
     <Fact>
     Public Sub SubDateForm_PickingADateClosesWithIt()
@@ -222,7 +222,7 @@ Public Class DialogTests
 
 #End Region
 
-#Region "J13 SubJyusyoForm, J14 SubJyusyoForm2"
+#Region "SubJyusyoForm, SubJyusyoForm2"
 
     Private Shared Sub PostalRows()
         Const cols As String = "INSERT INTO T021PostalCodeList (PslNum, PslNumSNo, RcdAplSttYmd, RcdAplTmtYmd, AllPfcNme, D20CtyDivWadTwnVlgNme, LclAdrNme, D62AzaChoumeNme, D40CtyDivWadTwnVlgSglBytKanNme, LclAdrSglBytKanNme, LrgLotPslNumNotPbnFlg) VALUES "

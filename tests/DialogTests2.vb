@@ -23,7 +23,7 @@ Public Class DialogTests2
                     "DELETE FROM T021AddressKajo WHERE AdrCod = '13999000000'")
     End Sub
 
-#Region "J15 SubKanshiMsgForm"
+#Region "SubKanshiMsgForm"
 
     Private Shared Function Popup() As SubKanshiMsgForm
         Return DirectCast(GetType(SubKanshiMsgForm).GetField("_frm", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), SubKanshiMsgForm)
@@ -81,7 +81,7 @@ Public Class DialogTests2
 
 #End Region
 
-#Region "J16 SubNameSelForm"
+#Region "SubNameSelForm"
 
     <Fact>
     Public Sub SubNameSelForm_ListsSetProductsAndSelectReturnsCodeAndName()
@@ -128,7 +128,7 @@ Public Class DialogTests2
 
 #End Region
 
-#Region "J17 SubPdtMstForm"
+#Region "SubPdtMstForm"
 
     <Fact>
     Public Sub SubPdtMstForm_NameSearchListsMatchesAndDoubleClickReturnsTheProduct()
@@ -158,7 +158,7 @@ Public Class DialogTests2
 
 #End Region
 
-#Region "J18 SubPrinterForm"
+#Region "SubPrinterForm"
 
     <Fact>
     Public Sub SubPrinterForm_ListsInstalledPrintersTraysAndReturnsTheChosenOne()
@@ -191,7 +191,7 @@ Public Class DialogTests2
 
 #End Region
 
-#Region "J19 SubTodokesakiForm"
+#Region "SubTodokesakiForm"
 
     Private Shared Sub HistoryRows(ByVal limit As String, Optional ByVal history As Boolean = True)
         TestDb.Exec("DELETE FROM T070SysControl WHERE com_member_id = 'M0000001' AND com_pc_id = 'P01' AND login_group_id = 'G01' AND login_user_id = 'U01'",
@@ -234,7 +234,7 @@ Public Class DialogTests2
 
 #End Region
 
-#Region "J20 SubYubingyoForm"
+#Region "SubYubingyoForm"
 
     Private Shared Sub OfficeRows()
         Const office As String = "INSERT INTO T021Office (CorCod, OBsCod, RcdAplSttYmd, RcdAplTmtYmd, OBsNme, OBsPslNum, OBsAdr, AllPfcCod, CtyDivWadTwnVlgCod, RpsTelNum, OBsCla, StfChgRsnCod) VALUES "

@@ -2,7 +2,7 @@ Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 
 ''' <summary>
-''' J27: parcel and letter fares through UnchinCalculator and the rate-engine stand-ins
+''' Parcel and letter fares through UnchinCalculator and the rate-engine stand-ins
 ''' (stubs/PAKSUMlib/paksum.txt, stubs/ZIPSUMlib/zipsum.txt). The shipments belong to a member
 ''' of their own (FARE0001) so no other test's rows take part.
 ''' </summary>

@@ -5,7 +5,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 
 ''' <summary>
-''' J25: the grids placed on a form, bound to a table, rows selected and ticked.
+''' The grids placed on a form, bound to a table, rows selected and ticked.
 ''' </summary>
 Public Class GridTests
 

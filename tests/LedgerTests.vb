@@ -2,7 +2,7 @@ Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
-''' <summary>J40 member ledgers: the row valid on the server date is found, an expired one is not.</summary>
+''' <summary>Member ledgers: the row valid on the server date is found, an expired one is not.</summary>
 Public Class LedgerTests
     Implements IDisposable
 

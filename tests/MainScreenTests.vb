@@ -7,7 +7,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Forms
 
-''' <summary>J3 main screen from T070FormSetting, J4 print selector panel, J5 field navigation and toggle state.</summary>
+''' <summary>Main screen from T070FormSetting, print selector panel, field navigation and toggle state.</summary>
 Public Class MainScreenTests
     Implements IDisposable
 

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
-''' <summary>J39 masters: register, search (TOP 50 keeps the first 50 in order), update, delete.</summary>
+''' <summary>Masters: register, search (TOP 50 keeps the first 50 in order), update, delete.</summary>
 Public Class MasterTests
     Implements IDisposable
 

@@ -2,7 +2,7 @@ Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
-''' <summary>J42 postal masters and J43 numbering.</summary>
+''' <summary>Postal masters and numbering.</summary>
 Public Class PostalNumberingTests
     Implements IDisposable
 

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
-''' <summary>J41 settings tables.</summary>
+''' <summary>Settings tables.</summary>
 Public Class SettingsTableTests
     Implements IDisposable
 

@@ -2,7 +2,7 @@ Imports Xunit
 Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 
-''' <summary>J38 shipment plans: T070DpcPlnTrxHer and the classes around it, on the test database.</summary>
+''' <summary>Shipment plans: T070DpcPlnTrxHer and the classes around it, on the test database.</summary>
 Public Class ShipmentPlanTests
 
     Public Sub New()

@@ -3,7 +3,7 @@ Imports Xunit
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 
 ''' <summary>
-''' J21 / J22 character rules: which characters EditText takes for its Tag kinds, its Shift-JIS byte
+''' Character rules: which characters EditText takes for its Tag kinds, its Shift-JIS byte
 ''' limit and Zip/Tel through Validator; which keys EditNumber takes (digits, decimals, minus).
 ''' </summary>
 Public Class TextInputTests
