@@ -29,11 +29,15 @@ Public Class DialogTests2
         Return DirectCast(GetType(SubKanshiMsgForm).GetField("_frm", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), SubKanshiMsgForm)
     End Function
 
-    ''' <summary>Waits for the popup that its own thread shows and loads; returns it and its message.</summary>
+    ''' <summary>
+    ''' Waits for the popup that its own thread shows and loads, and for the other one's modal loop to hide it; returns it and
+    ''' its message. Until its thread has finished creating the handle, Mono's InvokeRequired is False, and an Invoke from here
+    ''' would run on this thread.
+    ''' </summary>
     Private Shared Function WaitPopup(ByVal other As SubKanshiMsgForm, ByRef text As String) As SubKanshiMsgForm
         For i As Integer = 1 To 400
             Dim f As SubKanshiMsgForm = Popup()
-            If f IsNot Nothing AndAlso f IsNot other AndAlso f.IsHandleCreated AndAlso f.Visible Then
+            If f IsNot Nothing AndAlso f IsNot other AndAlso f.InvokeRequired AndAlso f.Visible AndAlso (other Is Nothing OrElse Not other.Visible) Then
                 text = CStr(f.Invoke(New Func(Of String)(Function() Ctl(Of Control)(f, "lblKanshiMessage").Text)))
                 ' Until Load has run, the label holds the designer's placeholder.
                 If Not text.StartsWith("yyyy") Then Return f
