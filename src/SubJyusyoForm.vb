@@ -197,15 +197,18 @@ Public Class SubJyusyoForm
                     If Core.LpcLengthB(m_param) > 6 Then
                         ' The split is by byte count in UTF-16, where a common kanji takes 2
                         ' bytes, so offset 6 is three characters. A 5-character parameter (10
-                        ' bytes) gives 3 characters to the prefecture and 2 to the city.
+                        ' bytes) gives 3 characters to the prefecture and 2 to the city. The
+                        ' four-character prefectures (神奈川県, 和歌山県, 鹿児島県) end in 県 at the
+                        ' fourth character and are split at offset 8.
+                        Dim pfcLen As Integer = If(m_param.IndexOf("県") = 3, 8, 6)
                         Dim lsb As LpcStringBuilder = New LpcStringBuilder(System.Text.Encoding.Unicode)
                         lsb.Append(m_param)
                         ' The prefecture must be set before the city, because a prefecture change
                         ' rebinds the city list and would wipe a city set earlier. If the city
                         ' text matches an entry, its change handler already searches once before
                         ' the search below.
-                        cmbTodofuken.Text = lsb.substringB(0, 6)
-                        cmbCtyDivWadTwnVlg.Text = lsb.substringB(6)
+                        cmbTodofuken.Text = lsb.substringB(0, pfcLen)
+                        cmbCtyDivWadTwnVlg.Text = lsb.substringB(pfcLen)
                     Else
                         cmbTodofuken.Text = m_param
                     End If

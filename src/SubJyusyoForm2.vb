@@ -339,9 +339,10 @@ Partial Public Class SubJyusyoForm2
         '行構造体に取得値設定
         m_JISData = New PostalRow
         m_JISData = GetPostRow(dr)
-
-        ' Unlike SetData, this path sets only the postal fields from GetPostRow and leaves
-        ' Kokyaku_adr1 to Kokyaku_adr3 at their defaults.
+        ' As in SetData, which the DoubleClick handler has run just before for the same row.
+        m_JISData.Kokyaku_adr1 = txtKokyaku_adr1.Text
+        m_JISData.Kokyaku_adr2 = txtKokyaku_adr2.Text
+        m_JISData.Kokyaku_adr3 = txtKokyaku_adr3.Text
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
     End Sub

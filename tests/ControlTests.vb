@@ -170,6 +170,8 @@ Public Class ControlTests
             Assert.Null(MessageOf(Sub() CallProtected(ed, "OnValidating", e)))
             Assert.False(e.Cancel)
             Assert.Equal("2024/01", ed.Text)
+            ed.Value = Nothing                                  ' clears the box
+            Assert.Equal("", ed.Text)
         End Using
     End Sub
 

@@ -226,10 +226,11 @@ Public Class DialogTests
 
     Private Shared Sub PostalRows()
         Const cols As String = "INSERT INTO T021PostalCodeList (PslNum, PslNumSNo, RcdAplSttYmd, RcdAplTmtYmd, AllPfcNme, D20CtyDivWadTwnVlgNme, LclAdrNme, D62AzaChoumeNme, D40CtyDivWadTwnVlgSglBytKanNme, LclAdrSglBytKanNme, LrgLotPslNumNotPbnFlg) VALUES "
-        TestDb.Exec("DELETE FROM T021PostalCodeList WHERE PslNum IN ('9990001', '9990002', '9980001')",
+        TestDb.Exec("DELETE FROM T021PostalCodeList WHERE PslNum IN ('9990001', '9990002', '9980001', '9960001')",
                     cols & "('9990001', '1', '20000101', '99991231', '東京都', '千代田区', '丸の内', '', 'ﾁﾖﾀﾞｸ', 'ﾏﾙﾉｳﾁ', '0')",
                     cols & "('9990002', '1', '20000101', '99991231', '東京都', '千代田区', '大手町', '', 'ﾁﾖﾀﾞｸ', 'ｵｵﾃﾏﾁ', '0')",
-                    cols & "('9980001', '1', '20000101', '99991231', '大阪府', '大阪市北区', '梅田', '', 'ｵｵｻｶｼｷﾀｸ', 'ｳﾒﾀﾞ', '0')")
+                    cols & "('9980001', '1', '20000101', '99991231', '大阪府', '大阪市北区', '梅田', '', 'ｵｵｻｶｼｷﾀｸ', 'ｳﾒﾀﾞ', '0')",
+                    cols & "('9960001', '1', '20000101', '99991231', '神奈川県', '横浜市', '元町', '', 'ﾖｺﾊﾏｼ', 'ﾓﾄﾏﾁ', '0')")
     End Sub
 
     <Fact>
@@ -249,6 +250,22 @@ Public Class DialogTests
         Assert.Equal("ﾁﾖﾀﾞｸ", dlg.JISData.D40CtyDivWadTwnVlgSglBytKanNme)
         ' was read from the city's column (SubJyusyoForm.vb:381)
         Assert.Equal("ｵｵﾃﾏﾁ", dlg.JISData.LclAdrSglBytKanNme)
+    End Sub
+
+    <Fact>
+    Public Sub SubJyusyoForm_AddressParameterIsSplitIntoPrefectureAndCity()
+        PostalRows()
+        For Each c In {({"東京都千代田区", "東京都", "千代田区"}), ({"神奈川県横浜市", "神奈川県", "横浜市"})}
+            Dim pfc As String = Nothing, cty As String = Nothing
+            Drive(Of SubJyusyoForm)(Function() New SubJyusyoForm(SubJyusyoForm.SEARCH_TYPE.JYUSHO, c(0)).ShowDialog(),
+                                    Sub(f)
+                                        pfc = Ctl(Of Control)(f, "cmbTodofuken").Text
+                                        cty = Ctl(Of Control)(f, "cmbCtyDivWadTwnVlg").Text
+                                        Click(f, "cmdCancel")
+                                    End Sub)
+            Assert.Equal(c(1), pfc)
+            Assert.Equal(c(2), cty)
+        Next
     End Sub
 
     <Fact>
@@ -303,6 +320,10 @@ Public Class DialogTests
         ' was read from the city's column (SubJyusyoForm2.vb:231)
         Assert.Equal("ﾏﾙﾉｳﾁ", dlg.JISData.LclAdrSglBytKanNme)
         Assert.Equal("丸の内", dlg.JISData.Kokyaku_adr3)
+        dlg = New SubJyusyoForm2("東京都", "千代田区", "丸の内")
+        Assert.Equal(DialogResult.OK, Drive(Of SubJyusyoForm2)(Function() dlg.ShowDialog(), Sub(f) DoubleClickRow(f, 1)))
+        Assert.Equal("9990001", dlg.JISData.PslNum)
+        Assert.Equal("丸の内", dlg.JISData.Kokyaku_adr3)         ' a double-click keeps the typed address too
         Assert.Equal(DialogResult.Cancel, Drive(Of SubJyusyoForm2)(Function() New SubJyusyoForm2("東京都", "千代田区", "霞が関").ShowDialog(),
                                                                    Sub(f)
                                                                        rows = RowCount(f)

@@ -282,6 +282,10 @@ Public Class GridTests
 
             ClickHeader(g, 0)                                       ' the check column does not sort
             Assert.Equal("NAME DESC,KEYNUM DESC", g.bsData.Sort)
+
+            Bind(g, dt.Clone())                                     ' Home and End on an empty grid do nothing
+            CallProtected(g, "OnKeyDown", New KeyEventArgs(Keys.Home))
+            CallProtected(g, "OnKeyDown", New KeyEventArgs(Keys.End))
         End Using
     End Sub
 

@@ -14,12 +14,13 @@ Public Class SettingsTableTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         TestDb.DeleteMemberRows(M, "T070SysControl", "T070MstBkupRestore", "T070PodStg", "T070VerInf", "T070MstCndCaptur",
-                                "T070MstStgInpOupHer", "T070SepDefLdgShtMstHer", "T070MenuSetting")
+                                "T070MstStgInpOupHer", "T070SepDefLdgShtMstHer", "T070MenuSetting", "T070MstStgInpOupBDw")
         TestDb.Exec("DELETE FROM T070FormSetting WHERE form_id = 'E2FORM'",
                     "DELETE FROM T070DispColumnChange WHERE pgid = 'E2PG'",
                     "DELETE FROM T070WrkToggleState WHERE pgId = 'E2PG'",
                     "DELETE FROM T070SigStgMst WHERE CODE_NO LIKE 'E2%'",
-                    "DELETE FROM T070TaxStg WHERE RcdAplSttYmd IN ('19000101', '19000102')")
+                    "DELETE FROM T070TaxStg WHERE RcdAplSttYmd IN ('19000101', '19000102')",
+                    "DELETE FROM T070MstDefInpOupDbs WHERE field_nm = 'E2FA'")
         TestDb.Init()
     End Sub
 
@@ -123,6 +124,14 @@ Public Class SettingsTableTests
         ' display_seq is a number: 10 is the largest, not "9".
         Assert.Equal(CInt(TestDb.Query("SELECT MAX(display_seq) FROM T070MstStgInpOupHer").Rows(0)(0)), T070MstStgInpOupHer.GetMaxDisplaySeq())
         Assert.True(T070MstStgInpOupHer.GetMaxDisplaySeq() >= 10)
+    End Sub
+
+    <Fact>
+    Public Sub MstStgInpOupBDw_FieldListOfAFilter()
+        Dim ctx As String = "'E2SETTNG', 'E2P', '" & Configuration.SystemContext.LoginGroupID & "', '" & Configuration.SystemContext.LoginUserID & "'"
+        TestDb.Exec("INSERT INTO T070MstStgInpOupBDw (com_member_id, com_pc_id, login_group_id, login_user_id, filter_nm, io_kbn, field_nm, item_pos) VALUES (" & ctx & ", 'F1', '1', 'E2FA', 1)",
+                    "INSERT INTO T070MstDefInpOupDbs (io_kbn, filter_sbt, field_nm, field_janm, order_no) VALUES ('1', 'S1', 'E2FA', 'A', 1)")
+        Assert.Equal({"E2FA"}, TestDb.Column(T070MstStgInpOupBDw.SelectInOutBTbl2("F1", "S1", "1"), "FIELD_NM"))
     End Sub
 
     <Fact>

@@ -64,6 +64,11 @@ Public Class TextInputTests
             Assert.False(box.Takes("x"c))
             Assert.True(box.Takes(ChrW(8)))                        ' Backspace and Ctrl+V stay usable
             Assert.True(box.Takes(ChrW(22)))
+            box.Format = "#,##0"
+            box.MaxLength = 7
+            box.Text = "1234567"
+            CallProtected(box, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal("1,234,567", box.Text)                 ' the formatted number stays whole
         End Using
     End Sub
 

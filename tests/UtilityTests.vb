@@ -132,6 +132,8 @@ Public Class UtilityTests
         Assert.True("abd" <> s)
         Assert.False("abc" <> s)
         Assert.Equal("abcde", CType(s + "d" & "e", String))
+        Assert.Equal("abc", s.Text)                             ' + and & make a new value
+        Assert.Same(LpcString.DefaultEncoding, CType("x", LpcString).EncMode)
     End Sub
 
     <Fact>

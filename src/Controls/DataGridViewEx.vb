@@ -18,8 +18,8 @@ Namespace Controls
         ''' </summary>
         Private Declare Sub keybd_event Lib "user32.dll" (ByVal bVk As Byte, _
                                                           ByVal bScan As Byte, _
-                                                          ByVal dwFlags As Long, _
-                                                          ByVal dwExtraInfo As Long)
+                                                          ByVal dwFlags As Integer, _
+                                                          ByVal dwExtraInfo As IntPtr)
         Private Const VK_CONTROL As Byte = &H11
         Private Const KEYEVENTF_EXTENDEDKEY As Integer = &H1
         Private Const KEYEVENTF_KEYUP As Integer = &H2
@@ -509,8 +509,8 @@ Namespace Controls
             ' physically, with the flag off, is left alone.
             If (Control.ModifierKeys And Keys.Control) = Keys.Control AndAlso mblnCtrl = True Then
                 keybd_event(VK_CONTROL, 0, KEYEVENTF_EXTENDEDKEY Or KEYEVENTF_KEYUP, 0)
-                mblnCtrl = False
             End If
+            mblnCtrl = False
         End Sub
 
         ''' <summary>
@@ -539,6 +539,8 @@ Namespace Controls
                        e.KeyCode <> Keys.Home AndAlso _
                        ((e.KeyCode <> Keys.A OrElse (e.KeyData And Keys.Control) <> Keys.Control)) Then
                     MyBase.OnKeyDown(e)
+                    Exit Sub
+                ElseIf Me.RowCount = 0 Then
                     Exit Sub
                 End If
 

@@ -70,7 +70,7 @@ Namespace Controls
             End Get
             Set(ByVal value As Object)
                 ' A DateTime is written in the form DateFormat shows.
-                If value.GetType.Equals(GetType(DateTime)) Then
+                If TypeOf value Is DateTime Then
                     Me.Text = CDate(value).ToString(Choose(m_ZDateFormat - 1, "yyyy/MM/dd", "yy/MM/dd", "yyyy/MM", "yy/MM"))
                 Else
                     Me.Text = CStr(value)

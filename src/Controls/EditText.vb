@@ -74,6 +74,12 @@ Namespace Controls
         Private isKeyDelete As Boolean
 
         ''' <summary>
+        ''' Set by OnLostFocus while it writes the formatted number, so OnTextChanged keeps it
+        ''' whole, with the separators that Format puts in.
+        ''' </summary>
+        Private isFormatting As Boolean
+
+        ''' <summary>
         '''    キーを御した時
         ''' </summary>
         ''' <param name="e"></param>
@@ -95,18 +101,19 @@ Namespace Controls
             ' Re-checks the whole text, so pasted or assigned text obeys the same rules as typed
             ' keys. Rejected characters are dropped, and the text is cut at the first character
             ' that would push the Core.Encoding byte count past MaxLength; MaxLength 0 means no
-            ' byte limit. A ReadOnly box keeps every character of assigned text.
+            ' byte limit. A ReadOnly box keeps every character of assigned text. The number that
+            ' OnLostFocus formats is kept whole, separators included.
             Dim _array() As Char = Me.Text.ToCharArray
             Dim _txt As String = String.Empty
             Dim _len As Int32
             Dim I As Char
             For Each I In _array
-                If HandleText(I) And Not MyBase.ReadOnly Then
+                If HandleText(I) And Not MyBase.ReadOnly And Not isFormatting Then
                     Continue For
                 Else
                     _len = Core.Encoding.GetBytes(_txt & I.ToString).Length
 
-                    If _len > MyBase.MaxLength And MyBase.MaxLength > 0 Then
+                    If _len > MyBase.MaxLength And MyBase.MaxLength > 0 And Not isFormatting Then
                         Exit For
                     End If
                     _txt &= I.ToString
@@ -264,7 +271,9 @@ Namespace Controls
             If Not Me.Format Is String.Empty Then
                 ' Only a Tag of exactly "9", digits only, gets number formatting on leaving focus.
                 If CStr(Me.Tag) = "9" And Me.Text <> String.Empty Then
+                    isFormatting = True
                     Me.Text = Me.NumbericFormat(Me.Text)
+                    isFormatting = False
                 End If
             End If
             MyBase.SelectionLength = 0

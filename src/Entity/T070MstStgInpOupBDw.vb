@@ -212,7 +212,7 @@ Namespace Entity
             sql.AppendLine("     AND IO_B.field_nm = IO_BS.field_nm  ")
             sql.AppendLine(" AND IO_B.io_kbn = IO_BS.io_kbn ")
 
-            sql.AppendLine(" WHERE 1 = 2 ")
+            sql.AppendLine(" WHERE 1 = 1 ")
             sql.AppendLine(" AND IO_B.com_member_id = " & SqlHelper.GetSqlCharForString(SystemContext.ComMemberID))
             sql.AppendLine(" AND IO_B.com_pc_id = " & SqlHelper.GetSqlCharForString(SystemContext.ComPcID))
             sql.AppendLine(" AND IO_B.login_user_id = " & SqlHelper.GetSqlCharForString(SystemContext.LoginUserID))

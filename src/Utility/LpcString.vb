@@ -164,10 +164,7 @@ Namespace Utility
         ''' <returns>LpcString 文字列結合後</returns>
         ''' <remarks></remarks>
         Public Overloads Shared Operator +(ByVal text1 As LpcString, ByVal text2 As String) As LpcString
-            ' Modifies and returns text1 itself. After y = x + "a", x and y are the same instance,
-            ' and both hold the appended text.
-            text1.Text += text2
-            Return text1
+            Return New LpcString(text1.Text & text2, text1.EncMode)
         End Operator
 
         ''' <summary>
@@ -179,9 +176,7 @@ Namespace Utility
         ''' <remarks></remarks>
         Public Overloads Shared Operator +(ByVal text1 As LpcString, _
                                            ByVal text2 As LpcString) As LpcString
-            ' text1 is changed in place here too; text2 is only read.
-            text1.Text += text2.Text
-            Return text1
+            Return New LpcString(text1.Text & text2.Text, text1.EncMode)
         End Operator
 
         ''' <summary>
@@ -192,10 +187,7 @@ Namespace Utility
         ''' <returns>文字列結合後</returns>
         ''' <remarks></remarks>
         Public Overloads Shared Operator &(ByVal text1 As LpcString, ByVal text2 As String) As LpcString
-            ' Same as the + operators: text1 gains text2 and is returned, and no new instance is
-            ' made.
-            text1.Text += text2
-            Return text1
+            Return New LpcString(text1.Text & text2, text1.EncMode)
         End Operator
 
         ''' <summary>
@@ -206,8 +198,7 @@ Namespace Utility
         ''' <returns>文字列結合後</returns>
         ''' <remarks></remarks>
         Public Overloads Shared Operator &(ByVal text1 As LpcString, ByVal text2 As LpcString) As LpcString
-            text1.Text += text2.Text
-            Return text1
+            Return New LpcString(text1.Text & text2.Text, text1.EncMode)
         End Operator
 
         ''' <summary>
@@ -217,8 +208,7 @@ Namespace Utility
         ''' <returns>LpcString　文字列</returns>
         ''' <remarks></remarks>
         Public Shared Widening Operator CType(ByVal text As String) As LpcString
-            ' Always uses Encoding.Default and ignores any value assigned to DefaultEncoding.
-            Return New LpcString(text, System.Text.Encoding.Default)
+            Return New LpcString(text)
         End Operator
 
         ''' <summary>
