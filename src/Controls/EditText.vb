@@ -272,8 +272,11 @@ Namespace Controls
                 ' Only a Tag of exactly "9", digits only, gets number formatting on leaving focus.
                 If CStr(Me.Tag) = "9" And Me.Text <> String.Empty Then
                     isFormatting = True
-                    Me.Text = Me.NumbericFormat(Me.Text)
-                    isFormatting = False
+                    Try
+                        Me.Text = Me.NumbericFormat(Me.Text)
+                    Finally
+                        isFormatting = False
+                    End Try
                 End If
             End If
             MyBase.SelectionLength = 0
